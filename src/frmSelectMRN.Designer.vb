@@ -1,0 +1,67 @@
+Partial Class frmSelectMRN
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Friend WithEvents pnlTop As System.Windows.Forms.Panel
+    Friend WithEvents lblDummy As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents cbMRN As System.Windows.Forms.ComboBox
+    Friend WithEvents cmdRemove As OpenNETCF.Windows.Forms.LinkLabel
+    Friend WithEvents cmdClose As OpenNETCF.Windows.Forms.LinkLabel
+    Friend WithEvents cbSite As System.Windows.Forms.ComboBox
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.pnlTop = New System.Windows.Forms.Panel
+        Me.lblDummy = New System.Windows.Forms.Label
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.cbMRN = New System.Windows.Forms.ComboBox
+        Me.cmdRemove = New OpenNETCF.Windows.Forms.LinkLabel
+        Me.cmdClose = New OpenNETCF.Windows.Forms.LinkLabel
+        Me.cbSite = New System.Windows.Forms.ComboBox
+        Me.pnlTop.BackColor = System.Drawing.Color.LightSkyBlue
+        Me.pnlTop.Controls.Add(Me.lblDummy)
+        Me.pnlTop.Location = New System.Drawing.Point(-3, 0)
+        Me.pnlTop.Size = New System.Drawing.Size(320, 24)
+        Me.lblDummy.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        Me.lblDummy.Location = New System.Drawing.Point(8, 4)
+        Me.lblDummy.Size = New System.Drawing.Size(246, 16)
+        Me.lblDummy.Text = "TelmeTor.Net v4.1.4"
+        Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular)
+        Me.Label1.Location = New System.Drawing.Point(40, 32)
+        Me.Label1.Size = New System.Drawing.Size(184, 16)
+        Me.Label1.Text = "Select the required Patient:"
+        Me.cbMRN.Location = New System.Drawing.Point(40, 56)
+        Me.cbMRN.Size = New System.Drawing.Size(231, 21)
+        Me.cmdRemove.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Underline)
+        Me.cmdRemove.LinkColor = System.Drawing.Color.MidnightBlue
+        Me.cmdRemove.Location = New System.Drawing.Point(8, 264)
+        Me.cmdRemove.Size = New System.Drawing.Size(64, 23)
+        Me.cmdRemove.Text = "Cancel"
+        Me.cmdClose.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Underline)
+        Me.cmdClose.LinkColor = System.Drawing.Color.MidnightBlue
+        Me.cmdClose.Location = New System.Drawing.Point(270, 264)
+        Me.cmdClose.Size = New System.Drawing.Size(32, 23)
+        Me.cmdClose.Text = "OK"
+        Me.cbSite.Location = New System.Drawing.Point(40, 120)
+        Me.cbSite.Size = New System.Drawing.Size(100, 21)
+        Me.cbSite.Visible = False
+        Me.ClientSize = New System.Drawing.Size(314, 295)
+        Me.Controls.Add(Me.cbSite)
+        Me.Controls.Add(Me.cmdRemove)
+        Me.Controls.Add(Me.cmdClose)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.cbMRN)
+        Me.Controls.Add(Me.pnlTop)
+        Me.Text = "frmSelectMRN"
+
+    End Sub
+
+End Class
