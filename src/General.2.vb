@@ -74,6 +74,7 @@ Public Module General
     Enum MsgType
         mtError
         mtConfirm
+        mtStop
     End Enum
     Public debugMode As Boolean
     Public onlineChecking As Boolean

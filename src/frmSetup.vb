@@ -31,11 +31,11 @@ Public Class frmSetup
                 ' The key repeats over the data, so character LC+1 uses key character 1 again.
                 CA = Asc(Mid$(Cipher, (((Scan - 1) Mod LC) + 1)))
                 If Asc(Mid$(Data, Scan, 1)) >= 128 Then
-                    B = Chr$(Asc(Mid$(Data, Scan, 1)) Xor (CA And 127))
+                    B = Chr(Asc(Mid$(Data, Scan, 1)) Xor (CA And 127))
                 ElseIf Asc(Mid$(Data, Scan, 1)) >= 64 Then
-                    B = Chr$(Asc(Mid$(Data, Scan, 1)) Xor (CA And 63))
+                    B = Chr(Asc(Mid$(Data, Scan, 1)) Xor (CA And 63))
                 ElseIf Asc(Mid$(Data, Scan, 1)) >= 32 Then
-                    B = Chr$(Asc(Mid$(Data, Scan, 1)) Xor (CA And 31))
+                    B = Chr(Asc(Mid$(Data, Scan, 1)) Xor (CA And 31))
                 Else
                     B = Mid$(Data, Scan, 1)
                 End If

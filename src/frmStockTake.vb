@@ -41,12 +41,12 @@ Public Class frmStockTake
         ' saved in this session.
         currentRec = New BaseRecord("M")
         currentRec.SetDateAndTime()
-        currentRec.OperatorID = Op_Inst.OpId
+        currentRec.OperatorID = Op_Inst.OpCode
         ' The ID is taken from the hidden list at the index of the visible name.
         currentRec.StoreLoc1 = CStr(cbStoreIDs.Items(cbStores.SelectedIndex))
 
         oDisplayInfo.Items.Clear()
-        oDisplayInfo.Items.Add("OpID: " & Op_Inst.OpId)
+        oDisplayInfo.Items.Add("OpID: " & Op_Inst.OpCode)
         oDisplayInfo.Items.Add("Store: " & currentRec.StoreLoc1)
 
         Dim fOK, fExitLvl As Boolean
@@ -155,7 +155,7 @@ Public Class frmStockTake
         If MsgBox("Delete all stock records for " & cbStores.SelectedItem & " Are you sure?", MsgBoxStyle.YesNo, "") = vbYes Then
             ' A reset saves one record that carries only the operator and the store.
             currentRec = New BaseRecord("L")
-            currentRec.OperatorID = Op_Inst.OpId
+            currentRec.OperatorID = Op_Inst.OpCode
             currentRec.StoreLoc1 = CStr(cbStoreIDs.Items(cbStores.SelectedIndex))
             currentRec.Save()
         End If
