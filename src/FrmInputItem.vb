@@ -375,8 +375,9 @@ Public Class FrmInputItem
                 Return AddToCart()
             Case General.ProgramFunction.StockTake, General.ProgramFunction.POReceipt
                 If ItemFound() Then
-                    ' Packs are rejected for stock take and PO receipt even when found.
-                    If slData("prodtype") = "P" Then
+                    ' Packs are rejected for stock take and PO receipt even when found;
+                    ' Record Stock Count (an M record) counts them.
+                    If slData("prodtype") = "P" And General.currentRec.RecordType <> General.STOCKTAKERECORD Then
                         Return False
                     Else
                         Return True

@@ -97,7 +97,7 @@ Public Module General
     Public sldata_col As StringListCollection
     Public sCommand As String
     Public SipOn As Boolean
-    Public gBarcodeType As String
+    Public gBarcodeType As String = ""
     Public oDisplayInfo As New ListBox
     Public dataDir As String = "\"
     Public appdir As String = "\"

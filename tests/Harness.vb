@@ -9,11 +9,19 @@ Public Module Runner
     Public ReadOnly DataDir As String = "/diskonchip/telmetor.net/"
     Public ReadOnly TestData As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")
 
+    Private passed, failed As Integer
+    Private current As String
+    Private started As DateTime
+
     <STAThread()>
     Public Function Main(ByVal args() As String) As Integer
-        Dim passed, failed As Integer
+        Console.SetOut(New StreamWriter(Console.OpenStandardOutput()) With {.AutoFlush = True})
         For Each d As String In {AppDir, DataDir}
-            If Directory.Exists(Saved(d)) Then Directory.Delete(Saved(d), True)
+            ' Left by a run that was stopped: the saved folder is the user's own.
+            If Directory.Exists(Saved(d)) Then
+                If Directory.Exists(d) Then Directory.Delete(d, True)
+                Directory.Move(Saved(d), d)
+            End If
             If Directory.Exists(d) Then Directory.Move(d, Saved(d))
         Next
         Try
@@ -21,17 +29,18 @@ Public Module Runner
                 For Each m As Reflection.MethodInfo In t.GetMethods()
                     If m.GetCustomAttributes(GetType(TestAttribute), False).Length = 0 Then Continue For
                     If args.Length > 0 AndAlso Not (t.Name & "." & m.Name).Contains(args(0)) Then Continue For
-                    Dim name As String = t.Name & "." & m.Name
+                    current = t.Name & "." & m.Name
+                    started = DateTime.Now
                     Try
                         Reset()
                         m.Invoke(Activator.CreateInstance(t), Nothing)
                         Dialogs.Finish()
                         passed += 1
-                        Console.WriteLine("PASS " & name)
+                        Console.WriteLine("PASS " & current)
                     Catch ex As Exception
                         failed += 1
                         Dim inner As Exception = If(ex.InnerException, ex)
-                        Console.WriteLine("FAIL " & name & ": " & inner.Message)
+                        Console.WriteLine("FAIL " & current & ": " & inner.Message)
                         Console.WriteLine(inner.StackTrace)
                     Finally
                         Dialogs.Clear()
@@ -42,14 +51,27 @@ Public Module Runner
                 Next
             Next
         Finally
-            For Each d As String In {AppDir, DataDir}
-                If Directory.Exists(d) Then Directory.Delete(d, True)
-                If Directory.Exists(Saved(d)) Then Directory.Move(Saved(d), d)
-            Next
+            Restore()
         End Try
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Return If(failed = 0, 0, 1)
     End Function
+
+    Private Sub Restore()
+        For Each d As String In {AppDir, DataDir}
+            If Directory.Exists(d) Then Directory.Delete(d, True)
+            If Directory.Exists(Saved(d)) Then Directory.Move(Saved(d), d)
+        Next
+    End Sub
+
+    ''' <summary>A test still running after a minute is stuck in a dialog loop: the run ends there.</summary>
+    Public Sub CheckTime(ByVal dialogs As String)
+        If (DateTime.Now - started).TotalSeconds < 60 Then Return
+        Console.WriteLine("FAIL " & current & ": timed out; " & dialogs)
+        Restore()
+        Console.WriteLine(passed & " passed, " & failed + 1 & " failed")
+        Environment.Exit(1)
+    End Sub
 
     Private Function Saved(ByVal d As String) As String
         Return d.TrimEnd("/"c) & ".saved"
@@ -189,7 +211,7 @@ Public Class Dialogs
         Return CType(p.GetValue(parent, Nothing), Control)
     End Function
 
-    Private Shared Sub Invoke(ByVal c As Control, ByVal method As String, ByVal arg As Object)
+    Public Shared Sub Invoke(ByVal c As Control, ByVal method As String, ByVal arg As Object)
         Dim t As Type = c.GetType()
         Dim m As Reflection.MethodInfo = Nothing
         Do While m Is Nothing
@@ -227,6 +249,7 @@ Public Class Dialogs
     End Function
 
     Private Shared Sub timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
+        Runner.CheckTime(String.Join(" | ", unexpected))
         Dim f As Form = TopDialog()
         If f Is Nothing Then Return
         If f IsNot lastForm Then
@@ -240,8 +263,16 @@ Public Class Dialogs
         If answers.Count > 0 AndAlso answers.Peek().Kind = kind Then
             lastAct = DateTime.Now
             Dim a As Reply = answers.Dequeue()
-            a.Act(f)
             lastForm = Nothing
+            ' Posted, so that a dialog the answer opens runs its loop outside this tick.
+            f.BeginInvoke(New MethodInvoker(Sub()
+                                                 Try
+                                                     a.Act(f)
+                                                 Catch ex As Exception
+                                                     Dim inner As Exception = If(TypeOf ex Is Reflection.TargetInvocationException, ex.InnerException, ex)
+                                                     unexpected.Add("answer to " & a.Kind & " failed: " & inner.ToString())
+                                                 End Try
+                                             End Sub))
         ElseIf (DateTime.Now - lastAct).TotalSeconds > 5 Then
             unexpected.Add(kind & If(IsMessageBox(f), " """ & MessageText(f) & """", "") & If(answers.Count > 0, " while waiting for " & answers.Peek().Kind, ""))
             lastAct = DateTime.Now
