@@ -32,6 +32,7 @@ Public Module Runner
                     current = t.Name & "." & m.Name
                     started = DateTime.Now
                     Try
+                        Dialogs.Clear()
                         Reset()
                         m.Invoke(Activator.CreateInstance(t), Nothing)
                         Dialogs.Finish()
@@ -159,6 +160,7 @@ Public Class Dialogs
         Messages.Clear()
         unexpected.Clear()
         read.Clear()
+        timer.Start()
     End Sub
 
     ''' <summary>Fails when an expected dialog never came or an unexpected one did.</summary>
