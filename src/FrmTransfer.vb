@@ -14,6 +14,7 @@ Public Class FrmTransfer
     Private mode As General.TransferMode
     Private iWhichFile As Integer
     Private bGotFile As Boolean
+    Private bStarted As Boolean
     Private ftpThread As OpenNETCF.Threading.ThreadEx
     Private ftpTimeout As Integer = 30000
     Public Shared downloadFiles() As String = {"stores.txt", "stercomb.txt", "Eqptask.txt", "Operator.txt", "Product.txt", "sites.txt", "discreason.txt", "stockid.txt"}
@@ -194,9 +195,12 @@ Public Class FrmTransfer
     End Sub
 
     ''' <summary>
-    ''' The transfer starts from Paint so the form is drawn before the blocking FTP calls.
+    ''' The transfer starts from the first Paint so the form is drawn before the blocking FTP
+    ''' calls; later repaints leave it alone.
     ''' </summary>
     Private Sub FrmTransfer_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+        If bStarted Then Exit Sub
+        bStarted = True
         If mode = TransferMode.Upload Then
             UploadData()
         Else
