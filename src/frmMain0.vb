@@ -125,6 +125,7 @@ Public Class frmMain0
         'look at the connection status string as per the control panel in Setups
         'if it is online, then enable the online-only functions
         If Utility.DoingOnlineChecking() Then
+            Theatre.Enabled = True
             lbPatientAlloc.Enabled = True
             lbPrefCardAlloc.Enabled = True
             If General.UsePreAlloc = True Then

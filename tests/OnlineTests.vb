@@ -1,0 +1,123 @@
+''' <summary>Online mode: SQLServerStuff against the SQL Server stand-in and PostgreSQL with the rows of data/rows.sql.</summary>
+Public Class OnlineTests
+
+    Public Shared ReadOnly ConnectionString As String = "Data Source=127.0.0.1," & Environment.GetEnvironmentVariable("SQLSERVER_PORT") &
+        ";Initial Catalog=telmetor;User ID=telmetor;Password=telmetor;Encrypt=false"
+
+    ''' <summary>The settings the program reads at start, online, without the main window.</summary>
+    Private Shared Sub GoOnline()
+        SetIni("SITE", "GENERAL", "DBConnStr", ConnectionString)
+        General.find_data_dir("telmetor.net")
+        General.NORVATECIni = New General.NORVATECIniRecord
+        General.Op_Inst = New OpData
+        SQLServerStuff.CloseSQLConn()
+    End Sub
+
+    <Test()>
+    Public Sub OperatorPermissionComesFromTheDatabase()
+        GoOnline()
+        Dim found As New List(Of String)
+        For Each op As String In {"OP1", "OP2", "OPZ"}
+            General.Op_Inst.clear()
+            General.Op_Inst.OpCode = op
+            General.Op_Inst.permission = "103"
+            SQLServerStuff.sqlCheckOpIDPermission()
+            found.Add(General.Op_Inst.OpName & "/" & General.Op_Inst.StaffID)
+        Next
+        Equal("Olive Operator/5 NOT FOUND/-1 NOT FOUND/-1", String.Join(" ", found), "allowed, denied, unknown")
+    End Sub
+
+    <Test()>
+    Public Sub StoreIsFoundOnlyAtTheSite()
+        GoOnline()
+        Dim s As New StoreData With {.accno = "ST01"}
+        SQLServerStuff.sqlGetStoreData(s)
+        Equal("Main Store/10/ST01", s.cc & "/" & s.storeid & "/" & s.accno, "store of the site")
+        s = New StoreData With {.accno = "ST03"}
+        SQLServerStuff.sqlGetStoreData(s)
+        Equal("NOT FOUND", s.cc, "store of another site")
+    End Sub
+
+    Private Shared Function Product(ByVal code As String, ByVal partno As String) As StringList
+        Dim sl As New StringList
+        sl("prodcode") = code
+        sl("partno") = partno
+        sl("storeloc") = "ST01"
+        sl("serialno") = ""
+        SQLServerStuff.sqlGetProductData(sl)
+        Return sl
+    End Function
+
+    <Test()>
+    Public Sub ProductIsFoundByItemCodePartNumberOrGtin()
+        GoOnline()
+        Dim pack As StringList = Product("PACK1", "")
+        Equal("P/Basic tray/SC1", pack("prodtype") & "/" & pack("proddesc") & "/" & pack("stercomb"), "pack")
+        Dim stock As StringList = Product("STOCK1", "")
+        Equal("S/Gauze swabs/GZ-100", stock("prodtype") & "/" & stock("proddesc") & "/" & stock("partno"), "catalogue item")
+        General.currentRec = New BaseRecord("B")
+        General.currentRec.StoreLoc1 = "ST01"
+        Dim byPart As New StringList
+        byPart("prodcode") = "BS-7"
+        SQLServerStuff.sqlGetAllDescsForPartNo(byPart)
+        Equal("1/TRACK1/Bone screw/RB1", byPart("count") & "/" & byPart("itemcode1") & "/" & byPart("desc1") & "/" & byPart("rebatecode1"), "by part number")
+        Equal("NOT FOUND", Product("NOPE", "")("prodcode"), "unknown")
+        Dim part As String = Nothing
+        SQLServerStuff.sqlGetPartNoFromGTIN("09501101530003", part)
+        Equal("GZ-100", part, "part number of a GTIN")
+    End Sub
+
+    <Test()>
+    Public Sub EndOfCycleOfASerial()
+        GoOnline()
+        Dim states As New List(Of String)
+        For Each serial As String In {"000000000001", "000000000002", "999999999999"}
+            Dim eoc As String = Nothing
+            SQLServerStuff.sqlGetEOC(serial, eoc)
+            states.Add(eoc)
+        Next
+        Equal("REL PRO -1", String.Join(" ", states), "end of cycle")
+    End Sub
+
+    <Test()>
+    Public Sub SetupTestConnectionSucceedsOnlyWithTheServerThere()
+        SetIni("SITE", "GENERAL")
+        Dim main As frmMain0 = StartMain()
+        main.tcMain.SelectedIndex = 2
+        Dialogs.Type(Of FrmInputBox)("1234")
+        Dialogs.Do(Of frmSetup)(Sub(f)
+                                    f.DBConnStr.Text = ConnectionString
+                                    Dialogs.Press(f.btnTest)
+                                End Sub)
+        Dialogs.Answer("OK")
+        Dialogs.Do(Of frmSetup)(Sub(f)
+                                    f.DBConnStr.Text = "Data Source=127.0.0.1,1;Initial Catalog=telmetor;User ID=telmetor;Password=telmetor;Encrypt=false;Connect Timeout=2"
+                                    Dialogs.Press(f.btnTest)
+                                End Sub)
+        Dialogs.Answer("OK")
+        Dialogs.Answer("OK")
+        Dialogs.Click(Of frmSetup)("cmdCancel")
+        main.lbSetup.PerformClick()
+        Equal("Test connection succeeded", Dialogs.Messages(0), "with the server")
+        Equal("Test connection failed", Dialogs.Messages.Last(), "without it")
+    End Sub
+
+    <Test()>
+    Public Sub OnlineIssueItemsRefusesAPackThatIsNotReleased()
+        SetIni("SITE", "GENERAL", "DBConnStr", ConnectionString)
+        Dim main As frmMain0 = StartMain()
+        Check(main.lblDummy.Text.EndsWith("** online **"), "title " & main.lblDummy.Text)
+        Check(main.Theatre.Enabled AndAlso main.lbPatientAlloc.Enabled, "Theatre buttons enabled")
+        Dialogs.Type(Of FrmInputOperator)("OP1")
+        Dialogs.Type(Of FrmInputStoreLoc)("ST01")
+        Dialogs.Type(Of FrmInputStoreLoc)("ST02")
+        Dialogs.Type(Of FrmInputItem)("PACK1000000000002")
+        Dialogs.Answer("OK")
+        Dialogs.Type(Of FrmInputItem)("PACK1000000000001")
+        Dialogs.Click(Of FrmInputItem)("cmdCancel")
+        main.lbIssueItems.PerformClick()
+        Equal("You are trying to issue an UNCHECKED item!", Dialogs.Messages.Single(), "refusal")
+        Equal("000000000001", String.Join(" ", ScanningTests.Records("B").Select(Function(r) r("serialno"))), "issued packs")
+    End Sub
+
+End Class
