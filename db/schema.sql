@@ -20,9 +20,9 @@ create table storestockitem (storestockitemid int primary key, storecatalogueid 
     maqsid int, supplierlistid int, partnumber text, lotnumber text, qty int, expirydate timestamp);
 create table purchaseorderheader (purchaseorderheaderid int primary key, orderid text, storeid int);
 create table purchaseorderdetail (purchaseorderheaderid int, maqsid int, uomid int, qtyonbackorder int);
-create table patient (mrn text, name text, dob timestamp, site_id int);
+create table patient (mrn text, name text, dob timestamp, site_id text);
 create table patientprocedureheader (patientprocedureheaderid int primary key, mrn text,
-    refnumber text, statusid int, proceduredate timestamp, deleted int default 0);
+    refnumber text, statusid int, proceduredate timestamp, casenumber text, deleted int default 0);
 create table patientproceduredetail (patientprocedureheaderid int, storeid int, itemcode text,
     seriallotnumber text, itemtypefromid int default 0, qty int, deleted int default 0);
 create table processed (itemcode text, serialno text, endofcycle text);

@@ -419,14 +419,14 @@ Public Class frmMain0
             If (sReturnedRecs = "NOT FOUND") Then
                 System.Windows.Forms.MessageBox.Show("Could not connect to the wireless network")
 
-            ElseIf sReturnedRecs.IndexOf("^^") = -1 Then
+            ElseIf sReturnedRecs.IndexOf("item=") = -1 Then
                 'no items found for the preference card
                 Msg.ShowMsg("There are no items in this preference card!", General.MsgType.mtError)
             Else
 
                 ' The reply holds one record per "^"-separated part, with fields split on "|".
                 ' A reply "a|..^^b|.." splits into "a|..", "" and "b|..", and the empty part
-                ' is skipped. A reply with no "^^" anywhere is treated as an empty card.
+                ' is skipped. A reply with no item at all is treated as an empty card.
                 arrparts = sReturnedRecs.Split(CType("^", Char))
                 For Each partrec In arrparts
                     If partrec <> "" Then
@@ -548,7 +548,7 @@ Public Class frmMain0
                                 If sReturn <> "" Then
                                     'item is pre-allocated
                                     iRtn = 1
-                                    Msg.ShowMsg("Can''t assign this pack. It is pre-allocated to " & sReturn, General.MsgType.mtError)
+                                    Msg.ShowMsg("Can't assign this pack. It is pre-allocated to " & sReturn, General.MsgType.mtError)
                                 End If
                             End If
                         Case "DEF"
@@ -918,15 +918,15 @@ Public Class frmMain0
                 End If
                 sl.Set("qty", General.currentRec.Quantity)
                 SQLServerStuff.sqlPatientItemFound(sl)
-                ' The result codes for T differ from S. Here -2 is a connection failure, and
-                ' any result other than 0, -1 or -2 is reported as a wrong quantity.
+                ' The result codes are those of S: -3 is a connection failure, and any result
+                ' other than 0, -1 or -3 is reported as a wrong quantity.
                 ires = sl("result")
                 If ires = "0" Then
                     ReturnWhere.GetReturnToFF(General.currentRec.ReturnTo)
                     General.currentRec.Save()
                 ElseIf ires = "-1" Then
                     Msg.ShowMsg("Item/Lot was NOT assigned to this patient!", General.MsgType.mtError)
-                ElseIf ires = "-2" Then
+                ElseIf ires = "-3" Then
                     System.Windows.Forms.MessageBox.Show("could not connect to the wireless network")
                 Else
                     Msg.ShowMsg("Incorrect quantity", General.MsgType.mtError)

@@ -120,4 +120,101 @@ Public Class OnlineTests
         Equal("000000000001", String.Join(" ", ScanningTests.Records("B").Select(Function(r) r("serialno"))), "issued packs")
     End Sub
 
+    <Test()>
+    Public Sub ShoppingCartWritesOneORecordPerItem()
+        SetIni("SITE", "GENERAL", "DBConnStr", ConnectionString)
+        Dim main As frmMain0 = StartMain()
+        Dialogs.Type(Of FrmInputOperator)("OP1")
+        Dialogs.Type(Of FrmInputStoreLoc)("ST01")
+        Dialogs.Type(Of FrmInputItem)("STOCK1")
+        Dim uom As String = Nothing
+        Dialogs.Do(Of FrmInputQty)(Sub(f)
+                                       uom = f.lbUOM.Text
+                                       f.txtInput.Text = "3"
+                                       Dialogs.Press(f.cmdOK)
+                                   End Sub)
+        Dialogs.Type(Of FrmInputItem)("STOCK1")
+        Dialogs.Answer("OK")
+        Dialogs.Click(Of FrmInputItem)("cmdCancel")
+        main.lbCart.PerformClick()
+        Equal("UOM: EACH (5 on BO!)", uom, "unit and back order")
+        Equal("This item has already been scanned!", Dialogs.Messages.Single(), "second scan")
+        Dim o As Dictionary(Of String, String) = ScanningTests.Records("O").Single()
+        Equal("5/100/10/1/1000/3", o("staffid") & "/" & o("maqsid") & "/" & o("storeid") & "/" & o("SupplierListId") & "/" & o("StoreCatalogueId") & "/" & o("qty"), "cart line")
+    End Sub
+
+    <Test()>
+    Public Sub PurchaseOrderReceiptTakesNoMoreThanIsOutstanding()
+        SetIni("SITE", "GENERAL", "DBConnStr", ConnectionString)
+        Dim main As frmMain0 = StartMain()
+        Dialogs.Type(Of FrmInputOperator)("OP1")
+        Dialogs.Type(Of FrmInputBox)("PO100")
+        Dialogs.Type(Of FrmInputItem)("STOCK1")
+        Dialogs.Type(Of FrmInputQty)("7")
+        Dialogs.Answer("OK")
+        Dialogs.Type(Of FrmInputQty)("4")
+        Dialogs.Type(Of FrmInputItem)("TRACK1")
+        Dialogs.Type(Of FrmInputLot)("LOT9")
+        Dialogs.Type(Of FrmInputQty)("1")
+        Dialogs.Type(Of FrmInputItem)("DRAPE1")
+        Dialogs.Answer("OK")
+        Dialogs.Click(Of FrmInputItem)("cmdCancel")
+        main.btnReceiptPO.PerformClick()
+        Dialogs.Type(Of FrmInputOperator)("OP1")
+        Dialogs.Type(Of FrmInputBox)("PO999")
+        Dialogs.Answer("OK")
+        main.btnReceiptPO.PerformClick()
+
+        Equal("The quantity must not be more than 5|The item is not in the Purchase Order|The Purchase Order No. does not exist", String.Join("|", Dialogs.Messages), "messages")
+        Equal("STOCK1/100//4 TRACK1/101/LOT9/1", String.Join(" ", ScanningTests.Records("R").Select(Function(r) r("productid") & "/" & r("maqsid") & "/" & r("lotno") & "/" & r("qty"))), "receipts")
+        Check(ScanningTests.Records("R").All(Function(r) r("PONumber") = "PO100" AndAlso r("pohid") = "1"), "order")
+    End Sub
+
+    Private Shared Function ItemFound(ByVal code As String, ByVal lot As String, ByVal qty As String) As String
+        Dim sl As New StringList
+        sl("patientid") = "MRN1"
+        sl("procdate") = Now.ToString("dd/MM/yyyy")
+        sl("storeloc") = "ST01"
+        sl("episode") = ""
+        sl("prodcode") = code
+        sl("lotno") = lot
+        sl("qty") = qty
+        SQLServerStuff.sqlPatientItemFound(sl)
+        Return sl("result")
+    End Function
+
+    <Test()>
+    Public Sub PatientItemFoundResultCodes()
+        GoOnline()
+        Equal("0 -2 -1 0 -1", String.Join(" ", {ItemFound("STOCK1", "", "2"), ItemFound("STOCK1", "", "5"), ItemFound("DRAPE1", "", "1"),
+                                                ItemFound("TRACK1", "LOT7", "1"), ItemFound("TRACK1", "LOT8", "1")}), "found, short, not the patient's, lot, other lot")
+    End Sub
+
+    Private Shared Sub Exec(ByVal sql As String)
+        Using c As New System.Data.SqlClient.SqlConnection(ConnectionString)
+            c.Open()
+            Dim cmd As System.Data.SqlClient.SqlCommand = c.CreateCommand()
+            cmd.CommandText = sql
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    <Test()>
+    Public Sub StoreOwnsBuyInFollowsStockStrictAssignsAndExpiry()
+        GoOnline()
+        Dim expired As Boolean
+        Dim results As New List(Of String)
+        results.Add(MsgSrvClient.StoreOwnsBuyIn("S", "ST01", "STOCK1", "", "", 10).ToString())
+        results.Add(MsgSrvClient.StoreOwnsBuyIn("S", "ST01", "STOCK1", "", "", 60).ToString())
+        results.Add(MsgSrvClient.StoreOwnsBuyIn("T", "ST01", "TRACK1", "", "LOT7", 9, expired).ToString() & "/" & expired)
+        results.Add(MsgSrvClient.StoreOwnsBuyIn("T", "ST01", "TRACK1", "", "OLD1", 1, expired).ToString() & "/" & expired)
+        Exec("update settings set strict_assigns = 'Y'")
+        Try
+            results.Add(MsgSrvClient.StoreOwnsBuyIn("T", "ST01", "TRACK1", "", "LOT7", 9, expired).ToString())
+        Finally
+            Exec("update settings set strict_assigns = 'N'")
+        End Try
+        Equal("True False True/False True/True False", String.Join(" ", results), "enough, short S, short T, expired, short T when strict")
+    End Sub
+
 End Class
