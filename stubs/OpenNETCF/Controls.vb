@@ -92,8 +92,13 @@ Namespace Global.OpenNETCF.Windows.Forms
         [Default] = -1
     End Enum
 
+    ''' <summary>A month calendar in the handheld's sans serif font (Mono draws no days in its default one).</summary>
     Public Class MonthCalendar
         Inherits System.Windows.Forms.MonthCalendar
+
+        Public Sub New()
+            Font = New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, 8)
+        End Sub
 
         Public Shadows Property FirstDayOfWeek() As Day
             Get
