@@ -72,6 +72,38 @@ Public Class TheatreTests
     End Sub
 
     <Test()>
+    Public Sub AllocateRefusesUncheckedUsedAndUnsterilePacksAndAsksAboutExpiredStock()
+        Dim main As frmMain0 = StartTheatre()
+        OperatorStoreTheatreAndDate("")
+        Dialogs.Type(Of FrmInputPatient)("MRN1")
+        Dialogs.Answer("Yes")
+        Dialogs.Type(Of FrmInputItem)("PACK1000000000002")
+        Dialogs.Answer("OK")
+        Dialogs.Click(Of frmProcCheck)("btnScan")
+        Dialogs.Type(Of FrmInputItem)("PACK1000000000008")
+        Dialogs.Answer("OK")
+        Dialogs.Click(Of frmProcCheck)("btnScan")
+        Dialogs.Type(Of FrmInputItem)("TRACK1")
+        Dialogs.Type(Of FrmInputLot)("OLD1")
+        Dialogs.Type(Of FrmInputQty)("1")
+        Dialogs.Answer("No")
+        Dialogs.Type(Of FrmInputItem)("TRACK1")
+        Dialogs.Type(Of FrmInputLot)("LOT7")
+        Dialogs.Type(Of FrmInputQty)("1")
+        Dialogs.Type(Of FrmInputItem)("CONS1")
+        Dialogs.Type(Of FrmInputQty)("2")
+        Dialogs.Type(Of FrmInputItem)("PACK1000000000006")
+        Dialogs.Answer("OK")
+        Dialogs.Click(Of frmProcCheck)("btnComplete")
+        Dialogs.Click(Of FrmTransfer)("cmdOK")
+        main.lbPatientAlloc.PerformClick()
+
+        Equal("DO NOT assign this item - it has not been CHECKED|Item has already been used by this patient|The stock is expired! Use anyway?|" &
+              "DO NOT assign this item - it is UNSTERILE", String.Join("|", Dialogs.Messages.Skip(1)), "refusals")
+        Equal("TRACK1/LOT7/1/T CONS1//2/C", String.Join(" ", Uploaded("C").Select(Function(r) r("productid") & "/" & r("lotno") & "/" & r("qty") & "/" & r("ptype"))), "items")
+    End Sub
+
+    <Test()>
     Public Sub AllocateUsingPreferenceCardAddsTheCardsUntrackedItemsFirst()
         Dim main As frmMain0 = StartTheatre()
         OperatorStoreTheatreAndDate("PROC1")
