@@ -68,6 +68,11 @@ Public Class StartTests
         SetIni("SITE", "GENERAL")
         Dim main As frmMain0 = StartMain()
         Dialogs.Answer("Yes")
+        ' The on-screen keyboard button calls the handheld's system library.
+        Dialogs.Do(Of FrmInputBox)(Sub(f)
+                                       Dialogs.Press(f.btnSip)
+                                       Dialogs.Press(f.btnSip)
+                                   End Sub)
         Dialogs.Type(Of FrmInputBox)("wrong")
         Dialogs.Answer("OK")
         main.ButtonEx1.PerformClick()
