@@ -24,11 +24,6 @@ Public Class RpcReader
         Return BitConverter.ToUInt16(b, p - 2)
     End Function
 
-    Private Function Int() As Integer
-        p += 4
-        Return BitConverter.ToInt32(b, p - 4)
-    End Function
-
     Private Function Text(ByVal bytes As Integer) As String
         p += bytes
         Return Encoding.Unicode.GetString(b, p - bytes, bytes)
@@ -47,52 +42,21 @@ Public Class RpcReader
         Dim type As Byte = [Byte]()
         Dim value As Object = DBNull.Value
         Select Case type
-            Case &H26, &H68, &H6D, &H6F ' intn, bitn, floatn, datetimen
+            Case &H26, &H6F ' intn, datetimen
                 [Byte]()
                 Dim len As Integer = [Byte]()
-                If len > 0 Then
-                    Select Case type
-                        Case &H68 : value = b(p) <> 0
-                        Case &H6D : value = If(len = 8, BitConverter.ToDouble(b, p), CDbl(BitConverter.ToSingle(b, p)))
-                        Case &H6F : value = New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(b, p)).AddMilliseconds(BitConverter.ToUInt32(b, p + 4) / 0.3)
-                        Case Else : value = If(len = 8, BitConverter.ToInt64(b, p), CLng(If(len = 4, BitConverter.ToInt32(b, p), If(len = 2, BitConverter.ToInt16(b, p), b(p)))))
-                    End Select
-                    If type = &H26 AndAlso len <= 4 Then value = CInt(CLng(value))
+                If len > 0 AndAlso type = &H6F Then
+                    value = New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(b, p)).AddMilliseconds(BitConverter.ToUInt32(b, p + 4) / 0.3)
+                ElseIf len > 0 Then
+                    value = If(len = 8, BitConverter.ToInt64(b, p), CLng(If(len = 4, BitConverter.ToInt32(b, p), If(len = 2, BitConverter.ToInt16(b, p), b(p)))))
+                    If len <= 4 Then value = CInt(CLng(value))
                 End If
                 p += len
-            Case &H38 : value = Int()
-            Case &H3D
-                value = New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(b, p)).AddMilliseconds(BitConverter.ToUInt32(b, p + 4) / 0.3)
-                p += 8
-            Case &H6A, &H6C ' decimal, numeric
-                [Byte]()
-                [Byte]()
-                Dim scale As Integer = [Byte]()
-                Dim len As Integer = [Byte]()
-                If len > 0 Then
-                    Dim sign As Byte = [Byte]()
-                    Dim mag(len - 1) As Byte
-                    Array.Copy(b, p, mag, 0, len - 1)
-                    Dim d As Decimal = CDec(New Numerics.BigInteger(mag).ToString()) / CDec(Math.Pow(10, scale))
-                    value = If(sign = 1, d, -d)
-                    p += len - 1
-                End If
-            Case &HE7, &HA7, &HEF, &HAF ' nvarchar, varchar, nchar, char
+            Case &HE7 ' nvarchar
                 ReadUShort()
                 p += 5
                 Dim len As Integer = ReadUShort()
-                If len <> &HFFFF Then
-                    value = If(type = &HE7 OrElse type = &HEF, Text(len), Encoding.Latin1.GetString(b, p, len))
-                    If type = &HA7 OrElse type = &HAF Then p += len
-                End If
-            Case &H63, &H23 ' ntext, text
-                Int()
-                p += 5
-                Dim len As Integer = Int()
-                If len <> -1 Then
-                    value = If(type = &H63, Text(len), Encoding.Latin1.GetString(b, p, len))
-                    If type = &H23 Then p += len
-                End If
+                If len <> &HFFFF Then value = Text(len)
             Case Else
                 Throw New FormatException("Unsupported parameter type " & type)
         End Select

@@ -126,10 +126,7 @@ Public Class Session
 #Region "Requests"
     Private Sub Batch(ByVal msg() As Byte)
         Dim start As Integer = If(Tds72, BitConverter.ToInt32(msg, 0), 0)
-        Dim sql As String = Encoding.Unicode.GetString(msg, start, msg.Length - start)
-        Dim params As New List(Of NpgsqlParameter)
-        If TSql.IsExecuteSql(sql) Then sql = TSql.ExecuteSqlText(sql, params)
-        Execute(sql, params)
+        Execute(Encoding.Unicode.GetString(msg, start, msg.Length - start), New List(Of NpgsqlParameter))
     End Sub
 
     ''' <summary>An sp_executesql call: the statement, its declarations, then the values.</summary>
@@ -138,9 +135,14 @@ Public Class Session
         Dim proc As String = r.ProcName()
         r.ReadUShort()
         Dim values As New List(Of KeyValuePair(Of String, Object))
-        Do While r.More
-            values.Add(r.Parameter())
-        Loop
+        Try
+            Do While r.More
+                values.Add(r.Parameter())
+            Loop
+        Catch ex As FormatException
+            Send(&H4, ErrorTokens(ex.Message))
+            Return
+        End Try
         If proc <> "sp_executesql" AndAlso proc <> "10" Then
             Send(&H4, ErrorTokens("Only sp_executesql is served, not " & proc))
             Return
@@ -168,7 +170,7 @@ Public Class Session
                 End Using
             End Using
             Send(&H4, w.ToArray())
-        Catch ex As Exception When TypeOf ex Is NpgsqlException OrElse TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is FormatException
+        Catch ex As Exception When TypeOf ex Is NpgsqlException OrElse TypeOf ex Is InvalidOperationException
             Console.WriteLine("error: " & ex.Message & " in " & sql)
             Send(&H4, ErrorTokens(ex.Message))
         End Try

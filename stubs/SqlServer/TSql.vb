@@ -23,47 +23,4 @@ Public Module TSql
         sql = Regex.Replace(sql, "convert\(\s*n?varchar\s*\(\s*\d+\s*\)\s*,\s*(.*?)\s*,\s*103\s*\)", "to_char($1, 'DD/MM/YYYY')", RegexOptions.IgnoreCase)
         Return sql
     End Function
-
-    Public Function IsExecuteSql(ByVal sql As String) As Boolean
-        Return Regex.IsMatch(sql, "^\s*exec(ute)?\s+sp_executesql\s", RegexOptions.IgnoreCase)
-    End Function
-
-    ''' <summary>"exec sp_executesql N'stmt', N'@a int, ...', @a=1, ..." as its statement and
-    ''' parameters, each value read as the type its declaration names.</summary>
-    Public Function ExecuteSqlText(ByVal sql As String, ByVal params As List(Of NpgsqlParameter)) As String
-        Dim literal As String = "(N?'(?:[^']|'')*'|[-\d.]+|NULL)"
-        Dim head As Match = Regex.Match(sql, "^\s*exec(?:ute)?\s+sp_executesql\s+" & literal & "(?:\s*,\s*" & literal & ")?", RegexOptions.IgnoreCase)
-        Dim statement As String = Unquote(head.Groups(1).Value)
-        Dim types As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-        If head.Groups(2).Success Then
-            For Each d As Match In Regex.Matches(Unquote(head.Groups(2).Value), "(@\w+)\s+(\w+)")
-                types(d.Groups(1).Value) = d.Groups(2).Value.ToLowerInvariant()
-            Next
-        End If
-        For Each a As Match In Regex.Matches(sql.Substring(head.Length), "(@\w+)\s*=\s*" & literal, RegexOptions.IgnoreCase)
-            Dim text As String = a.Groups(2).Value
-            Dim value As Object = DBNull.Value
-            If Not text.Equals("NULL", StringComparison.OrdinalIgnoreCase) Then
-                Dim t As String = ""
-                types.TryGetValue(a.Groups(1).Value, t)
-                text = Unquote(text)
-                Select Case t
-                    Case "int", "smallint", "tinyint" : value = Integer.Parse(text)
-                    Case "bigint" : value = Long.Parse(text)
-                    Case "bit" : value = text <> "0"
-                    Case "datetime", "smalldatetime", "date" : value = DateTime.Parse(text, Globalization.CultureInfo.InvariantCulture)
-                    Case "decimal", "numeric", "money", "float", "real" : value = Decimal.Parse(text, Globalization.CultureInfo.InvariantCulture)
-                    Case Else : value = text
-                End Select
-            End If
-            params.Add(Parameter(a.Groups(1).Value, value))
-        Next
-        Return statement
-    End Function
-
-    Private Function Unquote(ByVal s As String) As String
-        If s.StartsWith("N'") Then s = s.Substring(1)
-        If s.StartsWith("'") Then s = s.Substring(1, s.Length - 2).Replace("''", "'")
-        Return s
-    End Function
 End Module

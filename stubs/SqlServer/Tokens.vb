@@ -33,7 +33,6 @@ Public Class Tokens
         If t Is GetType(Boolean) Then Return "b"c
         If t Is GetType(DateTime) Then Return "d"c
         If t Is GetType(Decimal) Then Return "n"c
-        If t Is GetType(Double) OrElse t Is GetType(Single) Then Return "f"c
         Return "s"c
     End Function
 
@@ -54,7 +53,6 @@ Public Class Tokens
                 Case "b"c : Bytes(New Byte() {&H68, 1})
                 Case "d"c : Bytes(New Byte() {&H6F, 8})
                 Case "n"c : Bytes(New Byte() {&H6C, 17, 38, Scale})
-                Case "f"c : Bytes(New Byte() {&H6D, 8})
                 Case Else
                     Bytes(New Byte() {&HE7, &H40, &H1F})
                     Bytes(Collation)
@@ -90,7 +88,6 @@ Public Class Tokens
                         [Byte](17)
                         [Byte](If(value < 0, CByte(0), CByte(1)))
                         Bytes(data)
-                    Case "f"c : [Byte](8) : Bytes(BitConverter.GetBytes(CDbl(v)))
                     Case Else
                         Dim s() As Byte = Encoding.Unicode.GetBytes(Convert.ToString(v, Globalization.CultureInfo.InvariantCulture))
                         WriteUShort(CUShort(Math.Min(s.Length, 8000)))
