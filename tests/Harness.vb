@@ -199,8 +199,8 @@ Public Class Dialogs
     End Sub
 
     Public Shared Sub Press(ByVal c As Control)
-        If TypeOf c Is System.Windows.Forms.LinkLabel Then
-            Invoke(c, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+        If TypeOf c Is OpenNETCF.Windows.Forms.LinkLabel Then
+            Invoke(c, "OnClick", EventArgs.Empty)
         Else
             CType(c, Button).PerformClick()
         End If

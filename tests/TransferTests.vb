@@ -63,8 +63,10 @@ Public Class TransferTests
         Dialogs.Answer("Cancel")
         main.lbReceiveFiles.PerformClick()
         Equal("Overwrite existing files?|File stockid.txt not available for transfer|Error in transfer! Try again?", String.Join("|", Dialogs.Messages), "messages")
-        For Each name As String In FrmTransfer.downloadFiles
-            If name <> "stockid.txt" Then Equal("fresh " & name & vbCrLf, File.ReadAllText(DataDir & name), name)
+        ' Read under the names the program reads them by: each download replaces the old file.
+        Dim readNames() As String = {"stores.txt", "stercomb.txt", "EqpTask.txt", "operator.txt", "product.txt", "sites.txt", "discreason.txt"}
+        For i As Integer = 0 To readNames.Length - 1
+            Equal("fresh " & FrmTransfer.downloadFiles(i) & vbCrLf, File.ReadAllText(DataDir & readNames(i)), readNames(i))
         Next
         Check(File.ReadAllText(DataDir & "stockid.txt").StartsWith("ST01"), "the missing file leaves the local one")
     End Sub

@@ -18,24 +18,35 @@ Namespace Global.OpenNETCF.Windows.Forms
 
     Public Delegate Sub LinkLabelLinkClickedEventHandler(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs)
 
-    ''' <summary>A link label that raises LinkClicked when its text is clicked.</summary>
+    ''' <summary>A link label as the handheld draws it: its Text on one line from its top left, in
+    ''' LinkColor (underlined unless NeverUnderline, grey when disabled), cut at its edges. A click
+    ''' anywhere on it raises LinkClicked.</summary>
     Public Class LinkLabel
-        Inherits System.Windows.Forms.LinkLabel
+        Inherits System.Windows.Forms.Label
 
-        Public Shadows Event LinkClicked As LinkLabelLinkClickedEventHandler
+        Public Event LinkClicked As LinkLabelLinkClickedEventHandler
 
-        Public Shadows Property LinkBehavior() As LinkBehavior
-            Get
-                Return CType(MyBase.LinkBehavior, LinkBehavior)
-            End Get
-            Set(ByVal value As LinkBehavior)
-                MyBase.LinkBehavior = CType(value, System.Windows.Forms.LinkBehavior)
-            End Set
-        End Property
+        Public LinkColor As System.Drawing.Color = System.Drawing.Color.Blue
+        Public VisitedLinkColor As System.Drawing.Color
+        Public LinkBehavior As LinkBehavior
 
-        Protected Overrides Sub OnLinkClicked(ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-            MyBase.OnLinkClicked(e)
+        Protected Overrides Sub OnClick(ByVal e As EventArgs)
+            MyBase.OnClick(e)
             RaiseEvent LinkClicked(Me, New LinkLabelLinkClickedEventArgs())
+        End Sub
+
+        Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+            Dim color As System.Drawing.Color = If(Enabled, LinkColor, System.Drawing.SystemColors.GrayText)
+            Dim flags As System.Windows.Forms.TextFormatFlags = System.Windows.Forms.TextFormatFlags.SingleLine Or System.Windows.Forms.TextFormatFlags.NoPadding
+            Using linkFont As New System.Drawing.Font(Font, Font.Style And Not System.Drawing.FontStyle.Underline)
+                System.Windows.Forms.TextRenderer.DrawText(e.Graphics, Text, linkFont, System.Drawing.Point.Empty, color, flags)
+                If LinkBehavior = Global.OpenNETCF.Windows.Forms.LinkBehavior.NeverUnderline Then Return
+                ' The underline is drawn at the foot of the line: libgdiplus leaves it out at some fonts and sizes.
+                Dim y As Integer = Math.Min(linkFont.Height, Height) - 1
+                Using pen As New System.Drawing.Pen(color)
+                    e.Graphics.DrawLine(pen, 0, y, System.Windows.Forms.TextRenderer.MeasureText(Text, linkFont, Size, flags).Width, y)
+                End Using
+            End Using
         End Sub
     End Class
 
