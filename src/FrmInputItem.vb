@@ -294,6 +294,8 @@ Public Class FrmInputItem
                 Else
                     'Item was found by scanning a barcode which includes a GS1 GTIN
                     If ItsAPartNo(slData("partno")) Then
+                        ' As for a scanned part number, the product's details come from its code.
+                        If slData("prodcode") <> "NOT FOUND" Then GetProduct(slData)
                         If slData("prodcode") <> "NOT FOUND" Then
                             ' Remembered only when the GTIN resolved to a product.
                             General.gsLastGS1Barcode = input

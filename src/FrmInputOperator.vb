@@ -81,23 +81,25 @@ Public Class FrmInputOperator
 
             If Op_Inst.OpName = "NOT FOUND" Then
                 Try
-                    Dim SR As New System.IO.StreamReader(dataDir & "operator.txt", True)
-                    ' The loop stops at the first line matching both code and permission.
-                    While Op_Inst.OpName = "NOT FOUND"
-                        strLine = SR.ReadLine()
-                        If strLine Is Nothing Then
-                            'End Of file reached
-                            Exit While
-                        End If
-                        ' Fixed-width line of at least 39 characters: code in characters 1-16,
-                        ' name in 17-36, permission in 37-39.
-                        If strLine.Substring(0, 16).Trim = Op_Inst.OpCode And _
-                            CInt(strLine.Substring(36, 3).Trim) = CInt(Op_Inst.permission) Then
-                            Op_Inst.OpName = Trim(Mid(strLine, 17, 20))
-                        End If
-                    End While
-                    SR.Close()
-                Catch caughtEx As IO.IOException
+                    Using SR As New System.IO.StreamReader(dataDir & "operator.txt", True)
+                        ' The loop stops at the first line matching both code and permission.
+                        While Op_Inst.OpName = "NOT FOUND"
+                            strLine = SR.ReadLine()
+                            If strLine Is Nothing Then
+                                'End Of file reached
+                                Exit While
+                            End If
+                            ' Fixed-width line of at least 39 characters: code in characters 1-16,
+                            ' name in 17-36, permission in 37-39. Shorter lines are passed over,
+                            ' and only the permission of a matching code is read.
+                            If strLine.Length >= 39 AndAlso strLine.Substring(0, 16).Trim = Op_Inst.OpCode AndAlso _
+                                CInt(strLine.Substring(36, 3).Trim) = CInt(Op_Inst.permission) Then
+                                Op_Inst.OpName = Trim(Mid(strLine, 17, 20))
+                            End If
+                        End While
+                        SR.Close()
+                    End Using
+                Catch caughtEx As Exception
                     Utility.ShowError("Could not get operator details.", caughtEx, MsgBoxStyle.Exclamation)
                 End Try
             End If

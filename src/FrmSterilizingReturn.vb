@@ -38,6 +38,8 @@ Public Class FrmSterilizingReturn
         ' The array starts empty, so Length is 0 when the file holds no reasons.
         Dim r(-1) As String
         Dim iOK As Integer
+        ' The OK button carries the default reason, so it shows only once one is found.
+        btnOK.Visible = False
         Try
 
             rFile = New IO.StreamReader(dataDir & "reason.txt")
@@ -73,6 +75,7 @@ Public Class FrmSterilizingReturn
                 For iCount = 0 To r.Length - 1
                     If r(iCount) = sDefault.Trim Then
                         btnOK.Text = r(iCount)
+                        btnOK.Visible = True
                     Else
                         lbReturn.Items.Add(r(iCount))
                         lbReturn.Items.Add("")

@@ -62,6 +62,8 @@ Public Class FrmTransfer
             port = Convert.ToInt32(NORVATECIni.slSetup("FTP PORT"))
         Catch ex As Exception
             Me.lblStatus.Text = "Invalid FTP port. Check INI file."
+            Me.cmdOK.Visible = True
+            Exit Sub
         End Try
 
         Try
@@ -82,9 +84,9 @@ Public Class FrmTransfer
             currentFileSize = f.Length
 
             Dim remoteFile As String
-            ' hh is the 12-hour clock, so a morning and an afternoon time on the same day give the
-            ' same digits.
-            remoteFile = "SCAN" & NORVATECIni.slSetup("UNIT ID") & System.DateTime.Now.ToString("ddMMyyyyhhmmss")
+            ' HH is the 24-hour clock, so a morning and an afternoon time on the same day give
+            ' different names.
+            remoteFile = "SCAN" & NORVATECIni.slSetup("UNIT ID") & System.DateTime.Now.ToString("ddMMyyyyHHmmss")
             ftp.Put(dataDir & "scanned.dat", remoteFile & ".dtx")
             Me.lblStatus.Text = "Transfer successful."
 
@@ -101,6 +103,13 @@ Public Class FrmTransfer
             Dim msg As String = "Error transferring data. "
             If debugMode Then msg += ex.Message
             Me.lblStatus.Text = msg
+            ' As after a download, the connection is let go; a failing Quit is dropped.
+            If Not ftp Is Nothing Then
+                Try
+                    ftp.Quit()
+                Catch
+                End Try
+            End If
         End Try
 
         Me.cmdOK.Visible = True

@@ -124,11 +124,12 @@ Public Module General
     Public Function UsePreAlloc() As Boolean
         Try
             Dim sTmp As String
-            Dim oFS As New StreamReader(dataDir & "sites.txt")
-            Do
-                sTmp = oFS.ReadLine
-            Loop Until NORVATECIni.slSetup("SITE") = sTmp.Substring(0, 20).Trim
-            oFS.Close()
+            Using oFS As New StreamReader(dataDir & "sites.txt")
+                Do
+                    sTmp = oFS.ReadLine
+                Loop Until NORVATECIni.slSetup("SITE") = sTmp.Substring(0, 20).Trim
+                oFS.Close()
+            End Using
             If NORVATECIni.slSetup("SITE") = sTmp.Substring(0, 20).Trim Then
                 Try
                     UsePreAlloc = sTmp.Substring(70, 1) = "Y"
@@ -314,7 +315,8 @@ Public Module General
                         b = s.Substring(3)
                         GetVarValue(b, val, 12)
                     Case Else
-                        val = ""
+                        ' Keeps the value of an AI 23x read above.
+                        If AI.Substring(0, 2) <> "23" Then val = ""
                 End Select
             End If
             If val = "" Then

@@ -94,7 +94,7 @@ End Class
 ''' trimmed.
 ''' </summary>
 Public Class BaseRecord
-    Private Shared mRecordType As String
+    Private mRecordType As String
     Private mDateAndTime As String
     Private mBatchNo As String
     Private mSterilID As String
@@ -530,7 +530,7 @@ Public Class BaseRecord
 
     Public Sub Save()
         'write the record to the data file
-        Dim OutFile As System.IO.StreamWriter
+        Dim OutFile As System.IO.StreamWriter = Nothing
         Dim FileErr As System.IO.IOException
 
         'open the text file if it exists for appending or write if not found
@@ -785,6 +785,9 @@ Public Class BaseRecord
             ' Only IOException is caught here. The record is then not written and the caller is
             ' not told; any other exception passes on to the caller.
             MsgBox("Could not write record!", MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, "Error writing record")
+        Finally
+            ' A failed write closes the file too.
+            If Not OutFile Is Nothing Then OutFile.Close()
         End Try
     End Sub
 

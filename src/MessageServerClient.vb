@@ -582,9 +582,9 @@ Public Class MessageServerClient
         ' receivedata empty.
         numofbytes = stream.Read(revdata, 0, revdata.Length)
         receivedata = System.Text.Encoding.ASCII.GetString(revdata, 0, numofbytes)
-        ' Further reads happen only while bytes are already buffered, so the reply ends at the
-        ' first gap in incoming data.
-        While stream.DataAvailable
+        ' Like the request, a reply ends with its line end, so reads go on until it has come or
+        ' the server closes the connection.
+        While numofbytes > 0 AndAlso Not (receivedata.EndsWith(vbCr) OrElse receivedata.EndsWith(vbLf))
             numofbytes = stream.Read(revdata, 0, revdata.Length)
             receivedata = receivedata + System.Text.Encoding.ASCII.GetString(revdata, 0, numofbytes)
         End While

@@ -45,6 +45,7 @@ Public Class frmReturnWhere
             cbReason.Items.Add(sLine)
             sLine = sd.ReadLine
         End While
+        sd.Close()
         ' discreason.txt must hold at least one line; setting index 0 on an empty list throws.
         cbReason.SelectedIndex = 0
         rbCSSD.ForeColor = Color.Red

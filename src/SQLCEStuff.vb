@@ -197,17 +197,17 @@ Public Module SQLCEStuff
 
     Public Sub AddCartDataToTemp(ByRef sl As TelmeTor.NET.StringList)
         OpenConn()
-        scCmd.CommandText = "insert into temp(fStaffId,fTelmetorId,fStoreId,fQty,fSupplierListId,fStoreCatalogueId) values(?, ?, ?, ?, ?, ?)"
-        scCmd.Parameters.Clear()
-        ' Each value must parse as a whole number, qty within smallint range; non-numeric text
-        ' throws FormatException before the insert runs.
-        scCmd.Parameters.Add(New SqlCeParameter("fStaffId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("staffid"))
-        scCmd.Parameters.Add(New SqlCeParameter("fTelmetorId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("maqsid"))
-        scCmd.Parameters.Add(New SqlCeParameter("fStoreId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("storeid"))
-        scCmd.Parameters.Add(New SqlCeParameter("fQty", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("qty"))
-        scCmd.Parameters.Add(New SqlCeParameter("fSupplierListId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("supplierlistid"))
-        scCmd.Parameters.Add(New SqlCeParameter("fStoreCatalogueId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("storecatalogueid"))
         Try
+            scCmd.CommandText = "insert into temp(fStaffId,fTelmetorId,fStoreId,fQty,fSupplierListId,fStoreCatalogueId) values(?, ?, ?, ?, ?, ?)"
+            scCmd.Parameters.Clear()
+            ' Each value must parse as a whole number, qty within smallint range; non-numeric text
+            ' throws FormatException before the insert runs.
+            scCmd.Parameters.Add(New SqlCeParameter("fStaffId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("staffid"))
+            scCmd.Parameters.Add(New SqlCeParameter("fTelmetorId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("maqsid"))
+            scCmd.Parameters.Add(New SqlCeParameter("fStoreId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("storeid"))
+            scCmd.Parameters.Add(New SqlCeParameter("fQty", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("qty"))
+            scCmd.Parameters.Add(New SqlCeParameter("fSupplierListId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("supplierlistid"))
+            scCmd.Parameters.Add(New SqlCeParameter("fStoreCatalogueId", SqlDbType.Int)).Value = Convert.ToInt32(sl.Item("storecatalogueid"))
             scCmd.ExecuteNonQuery()
         Catch exp As SqlCeException
             MessageBox.Show(exp.HResult.ToString & " " & exp.Message)
@@ -235,28 +235,28 @@ Public Module SQLCEStuff
         End If
 
         OpenConn()
-        scCmd.CommandText = "insert into temp(fProdCode, fSerialNo, fDesc, fQty, fLotNo, fProdType, fPartNo, fStockType) " & _
-        " values(?, ?, ?, ?, ?, ?, ?, ?)"
-        scCmd.Parameters.Clear()
-        scCmd.Parameters.Add(New SqlCeParameter("fProdCode", SqlDbType.NVarChar)).Value = sl.Item("prodcode")
-        scCmd.Parameters.Add(New SqlCeParameter("fSerialNo", SqlDbType.NVarChar)).Value = sl.Item("serialno")
-
-        ' fDesc is nvarchar(60) in the patient table; the cut text is written back into sl as
-        ' well.
-        If sl.Item("proddesc").Length > 60 Then
-            sl.Item("proddesc") = sl.Item("proddesc").Substring(0, 60)
-        End If
-
-        scCmd.Parameters.Add(New SqlCeParameter("fDesc", SqlDbType.NVarChar)).Value = sl.Item("proddesc")
-        ' qty must be a whole number from -32768 to 32767 to fit smallint; Convert.ToInt16 throws
-        ' otherwise, and only SqlCeException is caught below.
-        scCmd.Parameters.Add(New SqlCeParameter("fQty", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("qty"))
-        scCmd.Parameters.Add(New SqlCeParameter("fLotNo", SqlDbType.NVarChar)).Value = sl.Item("lotno")
-
-        scCmd.Parameters.Add(New SqlCeParameter("fProdType", SqlDbType.NVarChar)).Value = sl.Item("prodtype")
-        scCmd.Parameters.Add(New SqlCeParameter("fPartNo", SqlDbType.NVarChar)).Value = sl.Item("partno")
-        scCmd.Parameters.Add(New SqlCeParameter("fStockType", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("stocktype"))
         Try
+            scCmd.CommandText = "insert into temp(fProdCode, fSerialNo, fDesc, fQty, fLotNo, fProdType, fPartNo, fStockType) " & _
+            " values(?, ?, ?, ?, ?, ?, ?, ?)"
+            scCmd.Parameters.Clear()
+            scCmd.Parameters.Add(New SqlCeParameter("fProdCode", SqlDbType.NVarChar)).Value = sl.Item("prodcode")
+            scCmd.Parameters.Add(New SqlCeParameter("fSerialNo", SqlDbType.NVarChar)).Value = sl.Item("serialno")
+
+            ' fDesc is nvarchar(60) in the patient table; the cut text is written back into sl as
+            ' well.
+            If sl.Item("proddesc").Length > 60 Then
+                sl.Item("proddesc") = sl.Item("proddesc").Substring(0, 60)
+            End If
+
+            scCmd.Parameters.Add(New SqlCeParameter("fDesc", SqlDbType.NVarChar)).Value = sl.Item("proddesc")
+            ' qty must be a whole number from -32768 to 32767 to fit smallint; Convert.ToInt16 throws
+            ' otherwise, and only SqlCeException is caught below.
+            scCmd.Parameters.Add(New SqlCeParameter("fQty", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("qty"))
+            scCmd.Parameters.Add(New SqlCeParameter("fLotNo", SqlDbType.NVarChar)).Value = sl.Item("lotno")
+
+            scCmd.Parameters.Add(New SqlCeParameter("fProdType", SqlDbType.NVarChar)).Value = sl.Item("prodtype")
+            scCmd.Parameters.Add(New SqlCeParameter("fPartNo", SqlDbType.NVarChar)).Value = sl.Item("partno")
+            scCmd.Parameters.Add(New SqlCeParameter("fStockType", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("stocktype"))
             scCmd.ExecuteNonQuery()
         Catch exp As SqlCeException
             MessageBox.Show(exp.Message)
@@ -270,23 +270,23 @@ Public Module SQLCEStuff
     Public Sub AddSTakeToTemp(ByRef sl As TelmeTor.NET.StringList)
         OpenConn()
 
-        scCmd.CommandText = "insert into temp(fProdCode, fSerialNo, fDesc, fQty, fLotNo, fProdType) " & _
-        " values(?, ?, ?, ?, ?, ?)"
-        scCmd.Parameters.Clear()
-        scCmd.Parameters.Add(New SqlCeParameter("fProdCode", SqlDbType.NVarChar)).Value = sl.Item("prodcode")
-        scCmd.Parameters.Add(New SqlCeParameter("fSerialNo", SqlDbType.NVarChar)).Value = sl.Item("serialno")
-
-        ' fDesc is nvarchar(100) in the stocktake table.
-        If sl.Item("proddesc").Length > 100 Then
-            sl.Item("proddesc") = sl.Item("proddesc").Substring(0, 100)
-        End If
-
-        scCmd.Parameters.Add(New SqlCeParameter("fDesc", SqlDbType.NVarChar)).Value = sl.Item("proddesc")
-        scCmd.Parameters.Add(New SqlCeParameter("fQty", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("qty"))
-        scCmd.Parameters.Add(New SqlCeParameter("fLotNo", SqlDbType.NVarChar)).Value = sl.Item("lotno")
-
-        scCmd.Parameters.Add(New SqlCeParameter("fProdType", SqlDbType.NVarChar)).Value = sl.Item("prodtype")
         Try
+            scCmd.CommandText = "insert into temp(fProdCode, fSerialNo, fDesc, fQty, fLotNo, fProdType) " & _
+            " values(?, ?, ?, ?, ?, ?)"
+            scCmd.Parameters.Clear()
+            scCmd.Parameters.Add(New SqlCeParameter("fProdCode", SqlDbType.NVarChar)).Value = sl.Item("prodcode")
+            scCmd.Parameters.Add(New SqlCeParameter("fSerialNo", SqlDbType.NVarChar)).Value = sl.Item("serialno")
+
+            ' fDesc is nvarchar(100) in the stocktake table.
+            If sl.Item("proddesc").Length > 100 Then
+                sl.Item("proddesc") = sl.Item("proddesc").Substring(0, 100)
+            End If
+
+            scCmd.Parameters.Add(New SqlCeParameter("fDesc", SqlDbType.NVarChar)).Value = sl.Item("proddesc")
+            scCmd.Parameters.Add(New SqlCeParameter("fQty", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("qty"))
+            scCmd.Parameters.Add(New SqlCeParameter("fLotNo", SqlDbType.NVarChar)).Value = sl.Item("lotno")
+
+            scCmd.Parameters.Add(New SqlCeParameter("fProdType", SqlDbType.NVarChar)).Value = sl.Item("prodtype")
             scCmd.ExecuteNonQuery()
         Catch exp As SqlCeException
             MessageBox.Show(exp.Message)
@@ -297,16 +297,17 @@ Public Module SQLCEStuff
 
     Public Sub AddStockToTemp(ByRef sl As TelmeTor.NET.StringList)
         OpenConn()
-        scCmd.CommandText = "insert into temp(fProdCode, fDesc, fQty, fProdType) values(?, ?, ?, ?)"
-        scCmd.Parameters.Clear()
-        scCmd.Parameters.Add(New SqlCeParameter("fProdCode", SqlDbType.NVarChar)).Value = sl.Item("prodcode")
-        If sl.Item("proddesc").Length > 60 Then
-            sl.Item("proddesc") = sl.Item("proddesc").Substring(0, 60)
-        End If
-        scCmd.Parameters.Add(New SqlCeParameter("fDesc", SqlDbType.NVarChar)).Value = sl.Item("proddesc")
-        scCmd.Parameters.Add(New SqlCeParameter("fQty", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("qty"))
-        scCmd.Parameters.Add(New SqlCeParameter("fProdType", SqlDbType.NVarChar)).Value = sl.Item("prodtype")
         Try
+            scCmd.CommandText = "insert into temp(fProdCode, fDesc, fQty, fProdType) values(?, ?, ?, ?)"
+            scCmd.Parameters.Clear()
+            scCmd.Parameters.Add(New SqlCeParameter("fProdCode", SqlDbType.NVarChar)).Value = sl.Item("prodcode")
+            ' fDesc is nvarchar(100) in the stock table.
+            If sl.Item("proddesc").Length > 100 Then
+                sl.Item("proddesc") = sl.Item("proddesc").Substring(0, 100)
+            End If
+            scCmd.Parameters.Add(New SqlCeParameter("fDesc", SqlDbType.NVarChar)).Value = sl.Item("proddesc")
+            scCmd.Parameters.Add(New SqlCeParameter("fQty", SqlDbType.SmallInt)).Value = Convert.ToInt16(sl.Item("qty"))
+            scCmd.Parameters.Add(New SqlCeParameter("fProdType", SqlDbType.NVarChar)).Value = sl.Item("prodtype")
             scCmd.ExecuteNonQuery()
         Catch exp As SqlCeException
             MessageBox.Show(exp.Message)

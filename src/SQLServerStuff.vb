@@ -69,10 +69,11 @@ Public Module SQLServerStuff
     End Function
 
     ''' <summary>
-    ''' This only clears the reference. The next DBIsConnected call builds and opens a new
-    ''' connection.
+    ''' Closes the connection and clears the reference. The next DBIsConnected call builds and
+    ''' opens a new connection.
     ''' </summary>
     Public Sub CloseSQLConn()
+        If Not ssConn Is Nothing Then ssConn.Close()
         ssConn = Nothing
     End Sub
 
@@ -255,7 +256,7 @@ Public Module SQLServerStuff
                 Return -1
             End If
         Catch ex As Exception
-
+            Return -1
         End Try
     End Function
 
@@ -500,8 +501,8 @@ Public Module SQLServerStuff
     End Sub
 
     ''' <summary>
-    ''' Only absence is signalled, by setting prodcode to "NOT FOUND". A found item leaves prodcode
-    ''' as it was.
+    ''' Only absence, or a lookup that fails, is signalled, by setting prodcode to "NOT FOUND". A
+    ''' found item leaves prodcode as it was.
     ''' </summary>
     Public Sub sqlCheckItemSerial(ByRef pParams As StringList)
         '--------------------------------------------------------
@@ -526,7 +527,7 @@ Public Module SQLServerStuff
 
             End If
         Catch ex As Exception
-
+            pParams("prodcode") = "NOT FOUND"
         End Try
     End Sub
 
@@ -557,7 +558,7 @@ Public Module SQLServerStuff
 
             End If
         Catch ex As Exception
-
+            pResult = "-1"
         End Try
     End Sub
 
@@ -769,9 +770,9 @@ Public Module SQLServerStuff
 
                     pParams.Set("expired", "0")
                     ' The expired flag is computed only for ptype T, and it does not block the
-                    ' assignment. today arrives as dd/mm/yyyy text (style 103) and is converted to
-                    ' a Date with the device culture.
-                    If (ptyp = "T") And (CType(ssRdr("exdate"), Date) < CType(ssRdr("today"), Date)) Then pParams.Set("expired", "1")
+                    ' assignment. today arrives as dd/mm/yyyy text (style 103) and is read day
+                    ' first whatever the device culture.
+                    If (ptyp = "T") AndAlso (CType(ssRdr("exdate"), Date) < Date.ParseExact(ssRdr("today"), "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)) Then pParams.Set("expired", "1")
                     ' Example: request 3 against a row holding 2. This gives "0" for ptype S. For
                     ' B, N or T it gives "1" when strict_assigns is off.
                     If req_qty <= ssRdr("qty") Then
@@ -846,7 +847,8 @@ Public Module SQLServerStuff
     ''' <summary>
     ''' pResult holds records separated by "^^". Fields are key=value separated by "|". The string
     ''' ends with "|eof=eof". Example: "item=A|desc=B|qty=2|itemtype=S|partno=^^item=C|...|eof=eof".
-    ''' A card with no qualifying items gives "|eof=eof". Only auto-assign categories are included.
+    ''' A card with no qualifying items gives "|eof=eof", and a lookup that fails "NOT FOUND". Only
+    ''' auto-assign categories are included.
     ''' </summary>
     Public Sub sqlGetPrefCardDetails(ByRef pParams As StringList, ByRef pResult As String)
         '--------------------------------------------------------
@@ -902,6 +904,7 @@ Public Module SQLServerStuff
             pResult = pResult + "|eof=eof"
 
         Catch ex As Exception
+            pResult = "NOT FOUND"
         End Try
     End Sub
 
@@ -1002,6 +1005,7 @@ Public Module SQLServerStuff
 
                 If Not ssRdr.Read Then
                     pParams("prodcode") = "NOT FOUND"
+                    Exit Sub
                 Else
                     pParams("specialproc") = "0"
                     pParams("proddesc") = ssRdr("packdescription").ToString()
@@ -1085,8 +1089,8 @@ Public Module SQLServerStuff
     End Sub
 
     ''' <summary>
-    ''' Result codes: "0" patient found, "9" not found, "2" store site could not be queried. When no
-    ''' patientsite is given, the site of storeloc's store is used.
+    ''' Result codes: "0" patient found, "9" not found, "2" store site or patient could not be
+    ''' queried. When no patientsite is given, the site of storeloc's store is used.
     ''' </summary>
     Public Sub sqlCheckPatientValid(ByRef pParams As StringList)
         '-----------------------------------------------------
@@ -1122,7 +1126,7 @@ Public Module SQLServerStuff
                 pParams("result") = "9"
             End If
         Catch ex As Exception
-
+            pParams("result") = "2"
         End Try
     End Sub
 
@@ -1171,7 +1175,7 @@ Public Module SQLServerStuff
     End Function
 
     ''' <summary>
-    ''' Returns the procedurelistid, or -1 when the code is unknown.
+    ''' Returns the procedurelistid, or -1 when the code is unknown or the lookup fails.
     ''' </summary>
     Public Function sqlCheckProcedureCode(ByVal pProcCode As String, ByRef pDesc As String) As Integer
         '----------------------------------------------------------------
@@ -1192,7 +1196,7 @@ Public Module SQLServerStuff
                 Return -1
             End If
         Catch ex As Exception
-
+            Return -1
         End Try
     End Function
 

@@ -378,6 +378,8 @@ Public Module Utility
                     'Get the next line
                     s = sr.ReadLine
                     If s Is Nothing Then Exit While
+                    'The next section means the setting is not in this one
+                    If s.StartsWith("[") Then Exit While
                     ipos = s.IndexOf("=")
                     If ipos > -1 Then
                         If s.Substring(0, ipos).ToUpper = SettingName Then
@@ -464,12 +466,13 @@ Public Module Utility
                 sArr.Add(SettingName & "=" & Value)
             End If
             'Write the arraylist back to the file again
-            Dim sw As New System.IO.StreamWriter(appdir & IniFileName)
-            For Each s In sArr
-                sw.WriteLine(s)
-            Next
-            sw.Flush()
-            sw.Close()
+            Using sw As New System.IO.StreamWriter(appdir & IniFileName)
+                For Each s In sArr
+                    sw.WriteLine(s)
+                Next
+                sw.Flush()
+                sw.Close()
+            End Using
         Catch ex As System.IO.IOException
             'Could not write the file (hmmph)
             MsgBox("Could not write to INI file.", MsgBoxStyle.Exclamation)

@@ -90,10 +90,6 @@ Partial Class frmListItems
         Me.dbg1.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.dbg1.Location = New System.Drawing.Point(0, 24)
         Me.dbg1.Size = New System.Drawing.Size(320, 232)
-        ' A desktop grid refuses two styles with the same (empty) mapping name; FillList sets it.
-        Me.tsPatient.MappingName = "patient"
-        Me.tsProcessed.MappingName = "processed"
-        Me.dbg1.TableStyles.Add(Me.tsPatient)
         Me.dbg1.TableStyles.Add(Me.tsProcessed)
         Me.dbg1.Text = "DataGrid1"
         '

@@ -63,6 +63,7 @@ Public Class frmMain0
 
         If PrevInstance.IsInstanceRunning Then
             ExitApp()
+            Exit Sub
         End If
 
         'Instantiate the pda class
@@ -74,6 +75,7 @@ Public Class frmMain0
         If Not (General.find_data_dir("telmetor.net")) Then
             MsgBox("Could not find TelmeTor.NET data directory! Please re-install TelmeTor.NET. Application will now terminate.", MsgBoxStyle.Critical)
             ExitApp()
+            Exit Sub
         End If
 
         'Get the user configuration settings from telmetor.net.ini
@@ -157,10 +159,11 @@ Public Class frmMain0
     End Sub
 
     ''' <summary>
-    ''' Disposes NORVATECIni before leaving, so no setting may be read after this call.
+    ''' Disposes NORVATECIni, when Load got as far as reading it, before leaving, so no setting
+    ''' may be read after this call.
     ''' </summary>
     Private Sub ExitApp()
-        General.NORVATECIni.Dispose()
+        If Not General.NORVATECIni Is Nothing Then General.NORVATECIni.Dispose()
         Utility.StopFullScreen(Me)
         Application.Exit()
     End Sub
@@ -511,6 +514,7 @@ Public Class frmMain0
                             SQLServerStuff.sqlGetPatientUsed(General.currentRec.SerialNo, sReturn)
                             If sReturn = "-1" Then
                                 Msg.ShowMsg("Could not connect to the wireless network", General.MsgType.mtError)
+                                iRtn = 1
                             ElseIf sReturn = General.currentRec.PatientID Then
                                 Msg.ShowMsg("Item has already been used by this patient", General.MsgType.mtError)
                                 iRtn = 1
@@ -1394,9 +1398,10 @@ Public Class frmMain0
                 'scan again
             End If
 
-            ' PartNo is blanked first so none carries over from the previous item. The lot
-            ' prompt appears only when sqlLotNoReqd returns True.
+            ' PartNo and LotNo are blanked first so none carries over from the previous item.
+            ' The lot prompt appears only when sqlLotNoReqd returns True.
             General.currentRec.PartNo = ""
+            General.currentRec.LotNo = ""
             If SQLServerStuff.sqlLotNoReqd(iMaqsid, iPOqty) Then
                 'input Lot No first
                 If Not (LotNo.GetLotNoFF(General.currentRec.LotNo, General.currentRec.PartNo)) Then
@@ -1540,6 +1545,7 @@ skip:
 
         all.Init(General.TransferMode.Upload, 0)
         all.ShowDialog()
+        all.Dispose()
         CheckIP()
     End Sub
 

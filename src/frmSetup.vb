@@ -103,17 +103,18 @@ Public Class frmSetup
 
         Try
             n = 0
-            Dim reader As New IO.StreamReader(dataDir & "sites.txt")
-            cmbSite.Items.Clear()
-            Do
-                aRow = reader.ReadLine()
-                If Not aRow Is Nothing AndAlso aRow <> "" Then
-                    ' Each non-blank line needs at least 20 characters. The site name is the first
-                    ' 20, trimmed.
-                    cmbSite.Items.Add(aRow.Substring(0, 20).Trim)
-                End If
-            Loop Until aRow Is Nothing
-            reader.Close()
+            Using reader As New IO.StreamReader(dataDir & "sites.txt")
+                cmbSite.Items.Clear()
+                Do
+                    aRow = reader.ReadLine()
+                    If Not aRow Is Nothing AndAlso aRow <> "" Then
+                        ' Each non-blank line needs at least 20 characters. The site name is the
+                        ' first 20, trimmed.
+                        cmbSite.Items.Add(aRow.Substring(0, 20).Trim)
+                    End If
+                Loop Until aRow Is Nothing
+                reader.Close()
+            End Using
         Catch ex As Exception
             ShowError("Could not retrieve SITE descriptions.", ex, MsgBoxStyle.Exclamation)
         End Try
@@ -136,18 +137,19 @@ Public Class frmSetup
         '09-01-2024: Add code to load FTP hosts so we can select suitable FTP server host.
         Try
             n = 0
-            Dim reader As New IO.StreamReader(dataDir & "hosts.txt")
-            cmbHosts.Items.Clear()
-            Do
-                aRow = reader.ReadLine()
-                If Not aRow Is Nothing AndAlso aRow <> "" Then
-                    ' Host names are the first 50 characters of each line, trimmed. Load errors
-                    ' are ignored because cmbHosts is hidden.
-                    cmbHosts.Items.Add(Trim(aRow.Substring(0, 50)))
-                End If
+            Using reader As New IO.StreamReader(dataDir & "hosts.txt")
+                cmbHosts.Items.Clear()
+                Do
+                    aRow = reader.ReadLine()
+                    If Not aRow Is Nothing AndAlso aRow <> "" Then
+                        ' Host names are the first 50 characters of each line, trimmed. Load
+                        ' errors are ignored because cmbHosts is hidden.
+                        cmbHosts.Items.Add(Trim(aRow.Substring(0, 50)))
+                    End If
 
-            Loop Until aRow Is Nothing
-            reader.Close()
+                Loop Until aRow Is Nothing
+                reader.Close()
+            End Using
         Catch ex As Exception
         End Try
         ' The delete link is offered only while scanned.dat exists.

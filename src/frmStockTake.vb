@@ -36,6 +36,8 @@ Public Class frmStockTake
 
 
     Private Sub btnScan_LinkClicked(ByVal sender As System.Object, ByVal e As OpenNETCF.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles btnScan.LinkClicked
+        ' With no store to choose there is nothing to count.
+        If cbStores.SelectedIndex = -1 Then Exit Sub
 
         ' One record is built here, and its date, time, operator and store apply to every item
         ' saved in this session.
@@ -152,6 +154,7 @@ Public Class frmStockTake
 
 
     Private Sub btnReset_LinkClicked(ByVal sender As System.Object, ByVal e As OpenNETCF.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles btnReset.LinkClicked
+        If cbStores.SelectedIndex = -1 Then Exit Sub
         If MsgBox("Delete all stock records for " & cbStores.SelectedItem & " Are you sure?", MsgBoxStyle.YesNo, "") = vbYes Then
             ' A reset saves one record that carries only the operator and the store.
             currentRec = New BaseRecord("L")
@@ -177,14 +180,17 @@ Public Class frmStockTake
         slIDs.Clear()
 
         sl_in = New IO.StreamReader(dataDir & "account.txt", True)
-        Do
-            s = sl_in.ReadLine
-            If Not s Is Nothing Then
-                slNames.Add(Trim(s.Substring(20, 20)))
-                slIDs.Add(Trim(s.Substring(0, 20)))
-            End If
-        Loop Until s Is Nothing
-        sl_in.Close()
+        Try
+            Do
+                s = sl_in.ReadLine
+                If Not s Is Nothing Then
+                    slNames.Add(Trim(s.Substring(20, 20)))
+                    slIDs.Add(Trim(s.Substring(0, 20)))
+                End If
+            Loop Until s Is Nothing
+        Finally
+            sl_in.Close()
+        End Try
 
     End Sub
 End Class

@@ -114,10 +114,13 @@ Public Class OnlineTests
         Dialogs.Type(Of FrmInputItem)("PACK1000000000002")
         Dialogs.Answer("OK")
         Dialogs.Type(Of FrmInputItem)("PACK1000000000001")
+        ' A GS1 barcode: its GTIN (AI 01) names the part number of STOCK1.
+        Dialogs.Type(Of FrmInputItem)("0109501101530003")
+        Dialogs.Type(Of FrmInputQty)("2")
         Dialogs.Click(Of FrmInputItem)("cmdCancel")
         main.lbIssueItems.PerformClick()
-        Equal("You are trying to issue an UNCHECKED item!", Dialogs.Messages.Single(), "refusal")
-        Equal("000000000001", String.Join(" ", ScanningTests.Records("B").Select(Function(r) r("serialno"))), "issued packs")
+        Equal("You are trying to issue an UNCHECKED item!", String.Join("|", Dialogs.Messages), "refusal")
+        Equal("PACK1/000000000001/1 STOCK1//2", String.Join(" ", ScanningTests.Records("B").Select(Function(r) r("productid") & "/" & r("serialno") & "/" & r("qty"))), "issued items")
     End Sub
 
     <Test()>
@@ -156,6 +159,8 @@ Public Class OnlineTests
         Dialogs.Type(Of FrmInputItem)("TRACK1")
         Dialogs.Type(Of FrmInputLot)("LOT9")
         Dialogs.Type(Of FrmInputQty)("1")
+        Dialogs.Type(Of FrmInputItem)("STOCK1")
+        Dialogs.Type(Of FrmInputQty)("1")
         Dialogs.Type(Of FrmInputItem)("DRAPE1")
         Dialogs.Answer("OK")
         Dialogs.Click(Of FrmInputItem)("cmdCancel")
@@ -166,7 +171,7 @@ Public Class OnlineTests
         main.btnReceiptPO.PerformClick()
 
         Equal("The quantity must not be more than 5|The item is not in the Purchase Order|The Purchase Order No. does not exist", String.Join("|", Dialogs.Messages), "messages")
-        Equal("STOCK1/100//4 TRACK1/101/LOT9/1", String.Join(" ", ScanningTests.Records("R").Select(Function(r) r("productid") & "/" & r("maqsid") & "/" & r("lotno") & "/" & r("qty"))), "receipts")
+        Equal("STOCK1/100//4 TRACK1/101/LOT9/1 STOCK1/100//1", String.Join(" ", ScanningTests.Records("R").Select(Function(r) r("productid") & "/" & r("maqsid") & "/" & r("lotno") & "/" & r("qty"))), "receipts")
         Check(ScanningTests.Records("R").All(Function(r) r("PONumber") = "PO100" AndAlso r("pohid") = "1"), "order")
     End Sub
 
@@ -214,7 +219,16 @@ Public Class OnlineTests
         Finally
             Exec("update settings set strict_assigns = 'N'")
         End Try
-        Equal("True False True/False True/True False", String.Join(" ", results), "enough, short S, short T, expired, short T when strict")
+        ' The server's date comes day first; a month-first device reads it the same way.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            results.Add(MsgSrvClient.StoreOwnsBuyIn("S", "ST01", "STOCK1", "", "", 10).ToString())
+            results.Add(MsgSrvClient.StoreOwnsBuyIn("T", "ST01", "TRACK1", "", "OLD1", 1, expired).ToString() & "/" & expired)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Equal("True False True/False True/True False True True/True", String.Join(" ", results), "enough, short S, short T, expired, short T when strict, month-first S and expired")
     End Sub
 
 End Class

@@ -22,6 +22,11 @@ Public Class RulesTests
     End Sub
 
     <Test()>
+    Public Sub Gs1LotIsFoundBehindAnElementOfAi23()
+        Equal("LOT7", General.Get_Value_For_GS1_AI("10", "0109501101530003" & "235X1" & Chr(29) & "10LOT7"), "lot")
+    End Sub
+
+    <Test()>
     Public Sub SaveWritesFixedWidthFieldsInRecordOrder()
         UseFolders()
         SetIni("SITE", "GENERAL")
@@ -36,6 +41,8 @@ Public Class RulesTests
         r.OperatorID = "OP1"
         r.LotNo = "LOT7"
         r.mStaffid = 42
+        ' A record of another type made before this one is saved leaves this one's type alone.
+        Dim other As New BaseRecord("D")
         r.Save()
         Dim dt As String = r.DateAndTime
         Equal("type=B||storeloc1=ST01                ||staffid=42||storeloc2=A-STORE-NAME-LONGER-||date=" & dt.Substring(0, 8) &

@@ -81,6 +81,8 @@ Public Class ScanningTests
     <Test()>
     Public Sub IssueItemsSavesBRecordsWithBothStores()
         SetIni("SITE", "GENERAL")
+        ' A blank line before the operators is passed over.
+        File.WriteAllText(DataDir & "Operator.txt", vbCrLf & File.ReadAllText(DataDir & "Operator.txt"))
         Dim main As frmMain0 = StartMain()
         Dialogs.Type(Of FrmInputOperator)("OPX")
         Dialogs.Answer("OK")

@@ -32,6 +32,23 @@ Public Class StartTests
     End Sub
 
     <Test()>
+    Public Sub StartWithoutIniSaysSoAndCloses()
+        ' Settings an earlier start read: Load must not go on to read them again.
+        General.find_data_dir("telmetor.net")
+        General.NORVATECIni = New General.NORVATECIniRecord
+        File.Delete(AppDir & "NORVATEC.INI")
+        Dialogs.Answer("OK")
+        Dim main As New frmMain0
+        Try
+            main.Show()
+        Catch ex As ObjectDisposedException
+            ' Mono's Show goes on with the form that Application.Exit disposed during its Load.
+        End Try
+        Equal("Could not find TelmeTor.NET data directory! Please re-install TelmeTor.NET. Application will now terminate.", Dialogs.Messages.Single(), "message")
+        Check(main.IsDisposed, "main window closed")
+    End Sub
+
+    <Test()>
     Public Sub SetupRefusesWrongSystemPassword()
         SetIni("SITE", "GENERAL")
         Dim main As frmMain0 = StartMain()

@@ -92,6 +92,9 @@ Public Class TheatreTests
         Dialogs.Type(Of FrmInputQty)("1")
         Dialogs.Type(Of FrmInputItem)("CONS1")
         Dialogs.Type(Of FrmInputQty)("2")
+        ' In use, but the patient it went to cannot be read.
+        Dialogs.Type(Of FrmInputItem)("PACK1000000000009")
+        Dialogs.Answer("OK")
         Dialogs.Type(Of FrmInputItem)("PACK1000000000006")
         Dialogs.Answer("OK")
         Dialogs.Click(Of frmProcCheck)("btnComplete")
@@ -99,7 +102,7 @@ Public Class TheatreTests
         main.lbPatientAlloc.PerformClick()
 
         Equal("DO NOT assign this item - it has not been CHECKED|Item has already been used by this patient|The stock is expired! Use anyway?|" &
-              "DO NOT assign this item - it is UNSTERILE", String.Join("|", Dialogs.Messages.Skip(1)), "refusals")
+              "Could not connect to the wireless network|DO NOT assign this item - it is UNSTERILE", String.Join("|", Dialogs.Messages.Skip(1)), "refusals")
         Equal("TRACK1/LOT7/1/T CONS1//2/C", String.Join(" ", Uploaded("C").Select(Function(r) r("productid") & "/" & r("lotno") & "/" & r("qty") & "/" & r("ptype"))), "items")
     End Sub
 

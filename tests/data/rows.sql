@@ -26,7 +26,7 @@ insert into productsupplieritem values (102, 1, 1, 'DR-1', 1, '');
 insert into storecatalogue values (1002, 10, 102, 'Drape', 1, '', false);
 insert into processed values ('PACK1', '000000000003', 'USE'), ('PACK1', '000000000004', 'DEF'),
     ('PACK1', '000000000005', 'REL'), ('PACK1', '000000000006', 'UNS'), ('PACK1', '000000000007', 'REL'),
-    ('PACK1', '000000000008', 'USE');
+    ('PACK1', '000000000008', 'USE'), ('PACK1', '000000000009', 'USE');
 insert into used values ('000000000003', 'MRN9'), ('000000000008', 'MRN1');
 insert into serialtrans values ('000000000004', 1, 'Old tear'), ('000000000004', 2, 'Torn wrap');
 insert into patientprocedureheader values (1, '', 'REF9', 0, current_date, '', 0), (2, 'MRN1', 'R2', 1, current_date, '', 0);
