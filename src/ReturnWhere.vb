@@ -55,10 +55,11 @@ Public Class frmReturnWhere
     Private Sub cmdOK_LinkClicked(ByVal sender As Object, ByVal e As OpenNETCF.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles cmdOK.LinkClicked
         If rbCSSD.Checked = True Then
             sRet = "C"
-            ' Only a discard records a reason; a store return leaves discreason as it was.
+            ' Only a discard records a reason; a store return clears the one of an earlier item.
             General.currentRec.discreason = cbReason.Text
         Else
             sRet = "S"
+            General.currentRec.discreason = ""
         End If
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub

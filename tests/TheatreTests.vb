@@ -203,8 +203,8 @@ Public Class TheatreTests
 
         Equal("Item was NOT assigned to this patient!|Incorrect quantity|Incorrect quantity", String.Join("|", Dialogs.Messages.Skip(1)), "refusals")
         Dim recs As List(Of Dictionary(Of String, String)) = Uploaded("G")
-        ' A store return keeps the reason of the discard before it.
-        Equal("PACK1/000000000008/1/C/Expired STOCK1//2/S/Expired", String.Join(" ", recs.Select(Function(r) r("productid") & "/" & r("serialno") & "/" & r("qty") & "/" & r("returnto") & "/" & r("reason"))), "returns")
+        ' A store return carries no reason, whatever the discard before it had.
+        Equal("PACK1/000000000008/1/C/Expired STOCK1//2/S/", String.Join(" ", recs.Select(Function(r) r("productid") & "/" & r("serialno") & "/" & r("qty") & "/" & r("returnto") & "/" & r("reason"))), "returns")
         Check(recs.All(Function(r) r("patientid") = "MRN1" AndAlso r("storeloc1") = "ST01"), "patient and store")
     End Sub
 
