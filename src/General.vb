@@ -1,794 +1,511 @@
-''' <summary>
-''' Holds the signed-in operator. clear sets StaffID to -1, which stands for no staff chosen. New
-''' calls clear, so no field starts as Nothing.
-''' </summary>
-Public Class OpData
-    Public permission As String
-    Public OpCode As String
-    Public OpName As String
-    Public StaffID As Integer
+Imports Atomic.CF
+Imports System.IO
+Public Module General
 
-    Public Sub clear()
-        permission = ""
-        OpCode = ""
-        OpName = ""
-        StaffID = -1
-    End Sub
+    Public iLastItemScanned As Int16
+    Public sLastDescScanned As String
+    Public iPartNoInx As Int16
+    Public sProcedure As String
+    Public gsLastGS1Barcode As String
 
-    Public Sub New()
-        clear()
-    End Sub
-End Class
+    Public Const PROCESSRECORD As String = "A"
+    Public Const ISSUEITEMRECORD As String = "B"
+    Public Const PATIENTITEMRECORD As String = "C"
+    Public Const STORERECORD As String = "D"
+    Public Const USEDITEMRECORD As String = "E"
+    Public Const CHECKRECORD As String = "F"
+    Public Const CANCELPATIENTRECORD As String = "G"
+    Public Const BATCHCHECKRECORD As String = "H"
+    Public Const WASHRECORD As String = "J"
+    Public Const WASHCHECKRECORD As String = "K"
+    Public Const RESETSTOCKRECORD As String = "L"
+    Public Const STOCKTAKERECORD As String = "M"
+    Public Const PATIENTREPORT As String = "P"
+    Public Const PURCHASEORDER As String = "O"
+    Public Const PORECEIPT As String = "R"
 
-''' <summary>
-''' New calls clear, so every field starts as an empty string rather than Nothing.
-''' </summary>
-Public Class EquipData
-    Public CycleID As String
-    Public CycleName As String
-    Public ID As String
-    Public Equip As String
-    Public TypeID As String
+    'pc
+    Public Const TCHECKITEMPROCESSING As String = "1001"
+    Public Const TCHECKITEMSTATUS As String = "1002"
+    Public Const TCHECKOPDETAILS As String = "1003"
+    Public Const TGETPRODUCTDATA As String = "1005"
+    Public Const TGETCONTROLPARAMS As String = "1006"
+    Public Const TSTOREOWNSITEM As String = "1007"
+    Public Const TSTOREOWNSBUYIN As String = "1008"
+    Public Const TCHECKBATCHNO As String = "1009"
+    Public Const TOKTOASSIGN As String = "1010"
+    Public Const TGETEOC As String = "1011"
+    Public Const TGETPATIENT As String = "1012"
+    Public Const TCHECKITEMANDSERIALNO As String = "1013"
+    Public Const TPATIENTFOUND As String = "1014"
+    Public Const TPATIENTVALID As String = "1015"
+    Public Const TGETPRODUCTFROMPARTNO As String = "1021"
+    Public Const TGETPREFCARDDETAILS As String = "1023"
+    Public Const TGET_ALL_DESCS_FOR_PARTNO As String = "1028"
+    Public Const TGET_DESC_FOR_PROD As String = "1029"
+    Public Const TGET_BO_QTY As String = "1030"
+    Public Const TGET_PARTNO_FROM_GS1 As String = "1031"
+    Public Const T_CHECK_ACTIVATION As String = "1040"
 
-    Public Sub clear()
-        CycleID = ""
-        CycleName = ""
-        ID = ""
-        Equip = ""
-        TypeID = ""
-    End Sub
+    Public Const TDBERROR As String = "99"
 
-    Public Sub New()
-        clear()
-    End Sub
-End Class
+    'objects
+    Public oPDA As pda
+    Public NORVATECIni As NORVATECIniRecord
+    Public frmMainInstance As frmMain0
+    Public frmSetupInstance As frmSetup
+    Public currentRec As BaseRecord 'recerence the current manip/prtn record
+    Public operatorid As String
+    Public Enum ProgramFunction
+        SterilizingProcess = 0
+        SterilizingCheck = 1
+        SterilizingReceive = 2
+        StoreIssue = 3
+        StoreReceipt = 4
+        PatientItems = 5
+        CancelPatientItem = 6
+        WashingProcess = 7
+        StockTake = 8
+        WashCheck = 9
+        ShoppingCart = 10
+        POReceipt = 11
+    End Enum
+    Public currentFunction As ProgramFunction
+    Enum MsgType
+        mtError
+        mtConfirm
+        mtStop
+    End Enum
+    Public debugMode As Boolean
+    Public onlineChecking As Boolean
+    Public debugOpt As Integer
 
-''' <summary>
-''' Same pattern: New calls clear, so the fields are never Nothing.
-''' </summary>
-Public Class BatchData
-    Public instruction As String
-    Public batchno As String
-    Public title As String
+    Public usingFTP As Boolean
+    Public Enum TransferMode
+        Upload = 0
+        Download = 1
+    End Enum
+    Public Delegate Sub GotData(ByVal value As String)
 
-    Public Sub clear()
-        instruction = ""
-        batchno = ""
-        title = ""
-    End Sub
+    Public IsWINCE As Boolean
+    Public IsWINCE5 As Boolean
 
-    Public Sub New()
-        clear()
-    End Sub
-End Class
-
-''' <summary>
-''' clear sets storeid to -1 for "no store chosen"; the string fields start empty.
-''' </summary>
-Public Class StoreData
-    Public sstep As String
-    Public accno As String
-    Public cc As String
-    Public detail As String
-    Public title As String
-    Public storeid As Integer
-
-    Public Sub clear()
-        sstep = ""
-        accno = ""
-        cc = ""
-        detail = ""
-        title = ""
-        storeid = -1
-    End Sub
-
-    Public Sub New()
-        clear()
-    End Sub
-End Class
-
-'Base record definition
-''' <summary>
-''' One scanned event, which Save writes to scanned.dat as a single line of key=value fields. Most
-''' setters pad or cut the value to a fixed width through PropVal, and the getters return it
-''' trimmed.
-''' </summary>
-Public Class BaseRecord
-    Private mRecordType As String
-    Private mDateAndTime As String
-    Private mBatchNo As String
-    Private mSterilID As String
-    Private mProductID As String
-    Private mSerialNo As String
-    Private mSerial20 As String
-    Private mOperatorID As String
-    Private mOPID2 As String
-    Private mCycleID As String
-    Private mCycleNo As String
-    Private mStatus As String
-    Private mStoreLoc1 As String
-    Private mReturnReason As String
-    Private mQty As String
-    Private mStoreLoc2 As String
-    Private mLotNo As String
-    Private mPatientID As String
-    Private mEpisode As String
-    Private mReturnTo As String
-    Private mProcessedItem As String
-    Private mType As String
-    Private mProcDate As String
-    Private mPrivPatient As String
-    Private mProvider_ref As String
-    Private mProc_id As String
-    Private mSupplier As String
-    Private mPartNo As String
-    Private mSiteID As String
-    Private mPatientSite As String
-    Private mDiscReason As String
-    Private mStocktakeID As String
-    ''' <summary>
-    ''' New sets only some of these public fields. mStaffid, mSupplierListId, mStoreCatalogueId,
-    ''' mTelmeTorId and mPOHID stay 0 until the caller sets them, and Save writes that 0 to the file.
-    ''' </summary>
-    Public mStaffid As Integer
-    Public mSupplierListId As Integer
-    Public mStoreCatalogueId As Integer
-    Public mTelmeTorId As Integer
-    Public mPONumber As String
-    Public mTheatreID As Integer
-    Public mPreAllocFlag As Integer
-    Public mMRNSkipped As Integer
-    Public mPreAllocRef As String
-    Public mSurgeonID As Integer
-    Public mProcedureID As Integer
-    Public mPrefCardID As Integer
-    Public mPOHID As Integer
-    Public mRoom As String
-    Public mStockType As Integer
-
-    'Properties
-    Public ReadOnly Property DateAndTime() As String
-        Get
-            Return mDateAndTime
-        End Get
-    End Property
-
-    Public Property BatchNo() As String
-        Get
-            ' The setter stores the value as given, without PropVal, so its width is whatever the
-            ' caller passed. Trim here throws if mBatchNo is Nothing, which New avoids by setting
-            ' it to "".
-            Return mBatchNo.Trim
-        End Get
-        Set(ByVal Value As String)
-            mBatchNo = Value
-        End Set
-    End Property
-
-    Public Property SterilID() As String
-        Get
-            Return mSterilID.Trim
-        End Get
-        Set(ByVal Value As String)
-            mSterilID = PropVal(Value, 10)
-        End Set
-    End Property
-
-    Public Property ProductID() As String
-        Get
-            Return mProductID.Trim
-        End Get
-        Set(ByVal Value As String)
-            mProductID = PropVal(Value, 25)
-        End Set
-    End Property
-
-    Public Property SerialNo() As String
-        Get
-            Return mSerialNo.Trim
-        End Get
-        Set(ByVal Value As String)
-            ' Records A, E, F and J use this 14-character copy. Serial20 keeps up to 20 characters
-            ' of the same input, for records B, C, D, G and M.
-            mSerialNo = PropVal(Value, 14)
-            Me.Serial20 = Value
-        End Set
-    End Property
-
-    Public Property SiteID() As String
-        Get
-            Return mSiteID.Trim
-        End Get
-        Set(ByVal Value As String)
-            mSiteID = Value
-        End Set
-    End Property
-
-    Public Property PatientSite() As String
-        Get
-            Return mPatientSite.Trim
-        End Get
-        Set(ByVal Value As String)
-            mPatientSite = Value
-        End Set
-    End Property
-
-
-    Public Property Serial20() As String
-        Get
-            Return mSerial20.Trim
-        End Get
-        Set(ByVal Value As String)
-            mSerial20 = PropVal(Value, 20)
-        End Set
-    End Property
-
-    Public Property OperatorID() As String
-        Get
-            Return mOperatorID.Trim
-        End Get
-        Set(ByVal Value As String)
-            mOperatorID = PropVal(Value, 16)
-        End Set
-    End Property
-
-    Public Property OpID2() As String
-        Get
-            Return mOPID2.Trim
-        End Get
-        Set(ByVal Value As String)
-            mOPID2 = PropVal(Value, 16)
-        End Set
-    End Property
-
-    Public Property CycleID As String
-        Get
-            Return mCycleID.Trim
-        End Get
-        Set(ByVal Value As String)
-            mCycleID = PropVal(Value, 2)
-        End Set
-    End Property
-
-    Public Property Supplier() As String
-        Get
-            Return mSupplier.Trim
-        End Get
-        Set(ByVal Value As String)
-            mSupplier = PropVal(Value, 20)
-        End Set
-    End Property
-
-
-    Public Property CycleNo() As String
-        Get
-            Return mCycleNo.Trim
-        End Get
-        Set(ByVal Value As String)
-            mCycleNo = PropVal(Value, 20)
-        End Set
-    End Property
-
-    Public ReadOnly Property RecordType() As String
-        Get
-            Return mRecordType
-        End Get
-    End Property
-
-    Public Property Quantity() As String
-        Get
-            Return mQty.Trim
-        End Get
-        Set(ByVal Value As String)
-            ' Pads to the value's own length, so a quantity is never cut, and an empty string
-            ' becomes " ". Value must not be Nothing, because Value.Length is read before
-            ' PropVal's own Nothing check.
-            mQty = PropVal(Value, Value.Length)
-        End Set
-    End Property
-
-    Public Property StoreLoc1() As String
-        Get
-            Return mStoreLoc1.Trim
-        End Get
-        Set(ByVal Value As String)
-            mStoreLoc1 = PropVal(Value, 20)
-        End Set
-    End Property
-
-    Public Property StoreLoc2() As String
-        Get
-            Return mStoreLoc2.Trim
-        End Get
-        Set(ByVal Value As String)
-            mStoreLoc2 = PropVal(Value, 20)
-        End Set
-    End Property
-
-    Public Property Status() As String
-        Get
-            ' Unlike most getters, this returns the stored value untrimmed, padded to 20
-            ' characters.
-            Return mStatus
-        End Get
-        Set(ByVal Value As String)
-            mStatus = PropVal(Value, 20)
-        End Set
-    End Property
-
-    Public Property ReturnReason() As String
-        Get
-            Return mReturnReason.Trim
-        End Get
-        Set(ByVal Value As String)
-            mReturnReason = PropVal(Value, 30)
-        End Set
-    End Property
-
-    Public Property LotNo() As String
-        Get
-            Return mLotNo.Trim
-        End Get
-        Set(ByVal Value As String)
-            mLotNo = PropVal(Value, 20)
-        End Set
-    End Property
-
-    Public Property PartNo() As String
-        Get
-            Return mPartNo.Trim
-        End Get
-        Set(ByVal Value As String)
-            mPartNo = PropVal(Value, 35)
-        End Set
-    End Property
-
-    Public Property PatientID() As String
-        Get
-            Return mPatientID.Trim
-        End Get
-        Set(ByVal Value As String)
-            mPatientID = PropVal(Value, 20)
-        End Set
-    End Property
-
-    Public Property Episode() As String
-        Get
-            Return mEpisode.Trim
-        End Get
-        Set(ByVal Value As String)
-            mEpisode = PropVal(Value, 15)
-        End Set
-    End Property
-
-    Public Property StocktakeID() As String
-        Get
-            Return mStocktakeID.Trim
-        End Get
-        Set(ByVal Value As String)
-            mStocktakeID = PropVal(Value, 10)
-        End Set
-    End Property
-
-    Public Property ProcessedItem() As String
-        Get
-            Return mProcessedItem
-        End Get
-        Set(ByVal Value As String)
-            mProcessedItem = Value
-        End Set
-    End Property
-
-    Public Property pType() As String
-        Get
-            Return mType
-        End Get
-        Set(ByVal Value As String)
-            mType = Value
-        End Set
-    End Property
-
-    Public Property ReturnTo() As String
-        Get
-            Return mReturnTo
-        End Get
-        Set(ByVal Value As String)
-            mReturnTo = Value
-        End Set
-    End Property
-
-    Public Property ProcDate() As String
-        Get
-            Return mProcDate
-        End Get
-        Set(ByVal Value As String)
-            mProcDate = Value
-        End Set
-    End Property
-
-    Public Property PrivPatient() As String
-        Get
-            Return mPrivPatient
-        End Get
-        Set(ByVal Value As String)
-            mPrivPatient = Value
-        End Set
-    End Property
-
-    Public Property provider_ref() As String
-        Get
-            Return mProvider_ref
-        End Get
-        Set(ByVal Value As String)
-            mProvider_ref = Value
-        End Set
-    End Property
-
-    Public Property discreason() As String
-        Get
-            Return mDiscReason
-        End Get
-        Set(ByVal Value As String)
-            mDiscReason = Value
-        End Set
-    End Property
-
-    Public Property proc_id() As String
-        Get
-            Return mProc_id
-        End Get
-        Set(ByVal Value As String)
-            mProc_id = Value
-        End Set
-    End Property
-
+    Public Op_Inst As OpData
+    Public Equip_Inst As EquipData
+    Public Batch_Inst As BatchData
+    Public Store_Inst As StoreData
+    Public sldata_col As StringListCollection
+    Public sCommand As String
+    Public SipOn As Boolean
+    Public gBarcodeType As String = ""
+    Public oDisplayInfo As New ListBox
+    Public dataDir As String = "\"
+    Public appdir As String = "\"
 
     ''' <summary>
-    ''' Fits a value to lgth characters for the file layout. Nothing or "" gives a single space,
-    ''' longer values are cut and shorter ones right-padded. Example: PropVal("AB", 5) gives "AB   "
-    ''' and PropVal("ABCDEFG", 5) gives "ABCDE".
+    ''' gBarcodeType must be set before this call. Any type containing "EAN" counts as GS1.
     ''' </summary>
-    Public Function PropVal(ByVal Val As String, ByVal lgth As Integer) As String
-        If Val Is Nothing Then
-            Return " "
-        ElseIf Val.Length = 0 Then
-            Return " "
-        ElseIf Val.Length > lgth Then
-            Return Val.Substring(0, lgth)
-        Else
-            Return Val.PadRight(lgth)
+    Public Function GS1CodeWasScanned() As Boolean
+        GS1CodeWasScanned = gBarcodeType.IndexOf("EAN") <> -1
+    End Function
+
+    ''' <summary>
+    ''' Returns the index at which the line was added.
+    ''' </summary>
+    Public Function say(ByVal s As String) As Integer
+        say = oDisplayInfo.Items.Add(s)
+
+    End Function
+
+    ''' <summary>
+    ''' sites.txt uses fixed columns. The site name is in columns 1-20, trimmed. Column 71 holds "Y"
+    ''' to use pre-allocation.
+    ''' </summary>
+    Public Function UsePreAlloc() As Boolean
+        Try
+            Dim sTmp As String
+            Using oFS As New StreamReader(dataDir & "sites.txt")
+                Do
+                    sTmp = oFS.ReadLine
+                Loop Until NORVATECIni.slSetup("SITE") = sTmp.Substring(0, 20).Trim
+                oFS.Close()
+            End Using
+            If NORVATECIni.slSetup("SITE") = sTmp.Substring(0, 20).Trim Then
+                Try
+                    UsePreAlloc = sTmp.Substring(70, 1) = "Y"
+                Catch
+                    UsePreAlloc = False
+                End Try
+            Else
+                UsePreAlloc = False
+            End If
+        Catch
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' An empty serial or a missing collection is never a duplicate. Otherwise every entry's
+    ''' "serialno" is compared.
+    ''' </summary>
+    Public Function SerialAlreadyScanned(ByVal ser As String) As Boolean
+        Dim sl As StringList
+        SerialAlreadyScanned = False
+        If sldata_col Is Nothing Then
+            SerialAlreadyScanned = False
+        ElseIf Len(ser) > 0 Then
+            For Each sl In sldata_col
+                If sl.Item("serialno") = ser Then
+                    SerialAlreadyScanned = True
+                End If
+            Next
         End If
     End Function
 
-    'public methods
-    Public Sub New(ByVal Val As String)
-        mRecordType = Val
-        ' Must run before Save, which cuts mDateAndTime into its date and time parts.
-        SetDateAndTime()
-        ' Setting a field through its property pads it to its width, so after New a field like
-        ' SterilID holds spaces rather than "". Fields assigned directly here stay empty strings.
-        mBatchNo = "" 'set s/b first
-        SterilID = ""
-        ProductID = ""
-        ' Setting SerialNo also sets Serial20, so both start padded.
-        SerialNo = ""
-        OperatorID = ""
-        OpID2 = ""
-        CycleID = ""
-        CycleNo = ""
-        StoreLoc1 = ""
-        StoreLoc2 = ""
-        ReturnReason = ""
-        Quantity = ""
-        LotNo = ""
-        PatientID = ""
-        mEpisode = ""
-        ' These defaults are written when the caller leaves them alone: returnto "S" and
-        ' processeditem "P" in record G, pp "N" in record C.
-        ReturnTo = "S"
-        ProcessedItem = "P"
-        mType = ""
-        mProcDate = ""
-        mPrivPatient = "N"
-        mSupplier = ""
-        mPartNo = ""
-        mSiteID = ""
-        mPatientSite = ""
-        mDiscReason = ""
-        mStocktakeID = ""
-        mPONumber = ""
-        ' -1 marks these IDs as not chosen, and record C writes them as "-1".
-        mTheatreID = -1
-        mPreAllocFlag = 0
-        mMRNSkipped = 0
-        mPreAllocRef = ""
-        mSurgeonID = -1
-        mProcedureID = -1
-        mPrefCardID = -1
-        mRoom = ""
-        mStockType = 0
+    ''' <summary>
+    ''' Layouts are built for a 240-pixel width. On screens 246 or wider, panels at the top are
+    ''' stretched to full width and other controls move right by half the extra width. At 480, that
+    ''' is (480 - 240) \ 2 = 120.
+    ''' </summary>
+    Public Sub CheckSize(ByRef frm As Control.ControlCollection, ByVal w As Integer)
+        Dim ctl As Control
+        Dim iScreenwidth As Integer = Screen.PrimaryScreen.Bounds.Width
+        If iScreenwidth >= 246 Then
+            For Each ctl In frm
+                If TypeOf ctl Is Panel And ctl.Top = 0 Then
+                    Dim p As Panel
+                    p = CType(ctl, Panel)
+                    p.Width = iScreenwidth
+                Else
+                    ctl.Left += ((iScreenwidth - 240) \ 2)
+                End If
+            Next
+        End If
     End Sub
 
-    Public Sub SetDefaultBatch()
-        Dim BatchPrefix As String
+    Public Function TheHost() As String
+        TheHost = NORVATECIni.slSetup("REMOTE HOST")
+    End Function
 
-        'set the batch prefix
-        BatchPrefix = NORVATECIni.slSetup("UNIT ID")
-        ' Example: a Unit ID of "AB" becomes "   AB". The batch number is then "   AB", the 12
-        ' digits of yyMMddHHmmss and a space, 18 characters in all. Two calls within the same
-        ' second on the same unit give the same batch number.
-        If Len(BatchPrefix) > 5 Then BatchPrefix = BatchPrefix.Substring(0, 5)
-        While Len(BatchPrefix) < 5 : BatchPrefix = " " & BatchPrefix : End While
-        mBatchNo = BatchPrefix & System.DateTime.Now.ToString("yyMMddHHmmss") & " "
+    Public Function ThePort() As Integer
+        ' A non-numeric "WS REMOTE PORT" value makes Convert.ToInt32 throw.
+        ThePort = Convert.ToInt32(NORVATECIni.slSetup("WS REMOTE PORT"))
+    End Function
+
+    ''' <summary>
+    ''' Also sets dataDir and appdir. The result only reports whether NORVATEC.INI already exists in the
+    ''' application folder.
+    ''' </summary>
+    Public Function find_data_dir(ByVal directory As String) As Boolean
+        Dim CopiedPDSINI As Boolean
+        If Not IO.Directory.Exists("\application\telmetor.net") Then
+            IO.Directory.CreateDirectory("\application\telmetor.net")
+        End If
+        dataDir = "\diskonchip\telmetor.net\"
+
+        appdir = "\application\telmetor.net\"
+
+
+        If File.Exists("\application\telmetor.net\NORVATEC.INI") Then CopiedPDSINI = True
+        find_data_dir = CopiedPDSINI
+
+    End Function
+
+    ''' <summary>
+    ''' Copies at most iMax characters, stopping early at a GS (Chr 29) separator. With iMax 20 and
+    ''' "LOT7" + Chr(29) + "21…", val is "LOT7".
+    ''' </summary>
+    Private Sub GetVarValue(ByRef s As String, ByRef val As String, ByVal iMax As Integer)
+        Dim c As Char
+        Dim i, imx As Integer
+        If iMax > s.Length Then
+            imx = s.Length
+        Else
+            imx = iMax
+        End If
+        val = ""
+
+        For i = 0 To imx - 1
+            c = s(i)
+            If c <> Chr(29) Then
+                val &= s(i)
+            Else
+                Exit For
+            End If
+        Next
+
     End Sub
 
-    Public Sub SetDateAndTime() ' day month year hours mins
-        ' Gives 12 characters, ddMMyyyyHHmm. Some records write the first 8 as date and the last 4
-        ' as hhmm; others write the whole string as datetime.
-        mDateAndTime = System.DateTime.Now.ToString("ddMMyyyyHHmm")
-    End Sub
+    Private Sub Analyse(ByRef s As String, ByRef AI As String, ByRef val As String)
+        Dim b As String
+        Dim iAI As Integer
+        Dim e As Exception
 
-    Public Sub Save()
-        'write the record to the data file
-        Dim OutFile As System.IO.StreamWriter = Nothing
-        Dim FileErr As System.IO.IOException
-
-        'open the text file if it exists for appending or write if not found
-        'thus it is created.
+        ' The AI is tried as 2, then 3, then 4 digits. Each wider attempt runs only when the
+        ' narrower one produced no value.
+        AI = s.Substring(0, 2)
+        val = ""
         Try
-            ' Opens in append mode and creates the file if it is missing, so each Save adds one
-            ' line after the earlier ones. The path joins dataDir and the file name with nothing
-            ' between them, so dataDir must end with a separator.
-            OutFile = New System.IO.StreamWriter(dataDir & "scanned.dat", True)
-            ' Each case writes one line of key=value fields separated by "||", with "||" at the
-            ' end. A record type with no case here writes nothing. The site value is read from the
-            ' setup when Save runs, not when the record was created.
-            Select Case mRecordType
-                Case "A"
-                    OutFile.WriteLine( _
-                            "type=" + mRecordType + _
-                            "||datetime=" + mDateAndTime + _
-                            "||batchno=" + mBatchNo + _
-                            "||steriliserid=" + mSterilID + _
-                            "||productid=" + mProductID + _
-                            "||serialno=" + mSerialNo + _
-                            "||operatorid=" + mOperatorID + _
-                            "||staffid=" + CStr(mStaffid) + _
-                            "||cycleid=" + mCycleID + _
-                            "||site=" + NORVATECIni.slSetup("SITE") + _
-                            "||cycleno=" + mCycleNo + "||")
-
-                Case "B"
-                    'mstoreloc1 is location, store/change/decontam
-                    'mstoreloc2 is change new location
-                    OutFile.WriteLine( _
-                            "type=" + mRecordType + _
-                            "||storeloc1=" + mStoreLoc1 + _
-                            "||staffid=" + CStr(mStaffid) + _
-                            "||storeloc2=" + mStoreLoc2 + _
-                            "||date=" + mDateAndTime.Substring(0, 8) + _
-                            "||productid=" + mProductID + _
-                            "||serialno=" + mSerial20 + _
-                            "||partno=" + mPartNo + _
-                            "||qty=" + mQty + _
-                            "||ptype=" + mType + _
-                            "||operatorid=" + mOperatorID + _
-                            "||hhmm=" + mDateAndTime.Substring(8, 4) + _
-                            "||site=" + NORVATECIni.slSetup("SITE") + _
-                            "||lotno=" + mLotNo + "||")
-
-                Case "C"
-                    ' Unlike the other cases, several fields here are trimmed, so record C carries
-                    ' them without the fixed-width padding.
-                    OutFile.WriteLine( _
-                           "type=" + mRecordType + _
-                                "||patientid=" + Trim(mPatientID) + _
-                                "||episode=" + Trim(mEpisode) + _
-                                "||date=" + mDateAndTime.Substring(0, 8) + _
-                                "||productid=" + Trim(mProductID) + _
-                                "||serialno=" + Trim(mSerial20) + _
-                                "||qty=" + mQty + _
-                                "||ptype=" + mType + _
-                                "||operatorid=" + Trim(mOperatorID) + _
-                                "||storeloc1=" + Trim(mStoreLoc1) + _
-                                "||hhmm=" + mDateAndTime.Substring(8, 4) + _
-                                "||lotno=" + Trim(mLotNo) + _
-                                "||partno=" + Trim(mPartNo) + _
-                                "||pp=" + mPrivPatient + _
-                                "||provider_ref=" + mProvider_ref + _
-                                "||proc_id=" + mProc_id + _
-                                "||prefcardid=" + mPrefCardID.ToString + _
-                                "||surgeonid=" + mSurgeonID.ToString + _
-                                "||procedureid=" + mProcedureID.ToString + _
-                                "||site_id=" + mSiteID + _
-                                "||patientsite=" + mPatientSite + _
-                                "||procdate=" + mProcDate + _
-                                "||prealloc=" + mPreAllocFlag.ToString + _
-                                "||mrnskipped=" + mMRNSkipped.ToString + _
-                                "||staffid=" + CStr(mStaffid) + _
-                                "||theatreid=" + mTheatreID.ToString + _
-                                "||room=" + mRoom + _
-                                "||site=" + NORVATECIni.slSetup("SITE") + _
-                                "||preallocref=" + mPreAllocRef + _
-                                "||stocktype=" + mStockType.ToString + _
-                                "||")
-
-                Case "D"
-
-                    OutFile.WriteLine( _
-                            "type=" + mRecordType + _
-                            "||storeloc2=" + mStoreLoc2 + _
-                            "||date=" + mDateAndTime.Substring(0, 8) + _
-                            "||productid=" + mProductID + _
-                            "||serialno=" + mSerial20 + _
-                            "||partno=" + mPartNo + _
-                            "||qty=" + mQty + _
-                            "||ptype=" + mType + _
-                            "||operatorid=" + mOperatorID + _
-                            "||hhmm=" + mDateAndTime.Substring(8, 4) + _
-                            "||staffid=" + CStr(mStaffid) + _
-                            "||site=" + NORVATECIni.slSetup("SITE") + _
-                            "||lotno=" + mLotNo + _
-                            "||")
-
-                Case "E"
-                    OutFile.WriteLine( _
-                            "type=" + mRecordType + _
-                            "||storeloc2=" + mStoreLoc2 + _
-                            "||date=" + mDateAndTime.Substring(0, 8) + _
-                            "||productid=" + mProductID + _
-                            "||serialno=" + mSerialNo + _
-                            "||operatorid=" + mOperatorID + _
-                            "||staffid=" + CStr(mStaffid) + _
-                            "||hhmm=" + mDateAndTime.Substring(8, 4) + _
-                            "||site=" + NORVATECIni.slSetup("SITE") + _
-                            "||returnreason=" + mReturnReason + "||")
-
-                Case "F"
-                    OutFile.WriteLine( _
-                            "type=" + mRecordType + _
-                            "||datetime=" + mDateAndTime + _
-                            "||serialno=" + mSerialNo + _
-                            "||operatorid=" + mOperatorID + _
-                            "||staffid=" + CStr(mStaffid) + _
-                            "||status=" + mStatus + _
-                            "||site=" + NORVATECIni.slSetup("SITE") + _
-                            "||cycleno=" + mCycleNo + "||")
-
-                Case "G"
-                    'return from theatre product
-                    OutFile.WriteLine( _
-                        "type=" + mRecordType + _
-                        "||storeloc1=" + mStoreLoc1 + _
-                        "||date=" + mDateAndTime.Substring(0, 8) + _
-                        "||productid=" + mProductID + _
-                        "||serialno=" + mSerial20 + _
-                        "||qty=" + mQty + _
-                        "||ptype=" + mType + _
-                        "||operatorid=" + mOperatorID + _
-                        "||hhmm=" + mDateAndTime.Substring(8, 4) + _
-                        "||lotno=" + mLotNo + _
-                        "||partno=" + mPartNo + _
-                        "||returnto=" + mReturnTo + _
-                        "||processeditem=" + mProcessedItem + _
-                        "||episode=" + mEpisode + _
-                        "||patientid=" + mPatientID + _
-                        "||reason=" + mDiscReason + _
-                        "||patientsite=" + mPatientSite + _
-                        "||staffid=" + CStr(mStaffid) + _
-                        "||site=" + NORVATECIni.slSetup("SITE") + _
-                        "||procdate=" + mProcDate + _
-                        "||")
-
-                Case "H"
-                    'close cycle
-                    OutFile.WriteLine( _
-                            "type=" + mRecordType + _
-                            "||datetime=" + mDateAndTime + _
-                            "||operatorid=" + mOperatorID + _
-                            "||status=" + mStatus + _
-                            "||cycleno=" + mCycleNo + _
-                            "||site=" + NORVATECIni.slSetup("SITE") + _
-                            "||batchno=" + mBatchNo + "||")
-
-                Case "J"
-                    OutFile.WriteLine( _
-                            "type=" + mRecordType + _
-                            "||datetime=" + mDateAndTime + _
-                            "||batchno=" + mBatchNo + _
-                            "||steriliserid=" + mSterilID + _
-                            "||productid=" + mProductID + _
-                            "||serialno=" + mSerialNo + _
-                            "||operatorid=" + mOperatorID + _
-                            "||cycleid=" + mCycleID + _
-                            "||site=" + NORVATECIni.slSetup("SITE") + _
-                            "||cycleno=" + mCycleNo + "||")
-
-                Case "K"
-                    'return from theatre pack
-                    OutFile.WriteLine( _
-                          "type=" + mRecordType + _
-                          "||datetime=" + mDateAndTime + _
-                          "||operatorid=" + mOperatorID + _
-                          "||status=" + mStatus + _
-                          "||cycleno=" + mCycleNo + _
-                          "||site=" + NORVATECIni.slSetup("SITE") + _
-                          "||batchno=" + mBatchNo + "||")
-
-                Case "L"
-                    OutFile.WriteLine( _
-                            "type=" + mRecordType + _
-                            "||operatorid=" + mOperatorID + _
-                            "||productid=" + mProductID + _
-                            "||stocktakeid=" + mStocktakeID + _
-                            "||qty=" + mQty + _
-                            "||staffid=" + CStr(mStaffid) + _
-                            "||ptype=" + mType + _
-                            "||site=" + NORVATECIni.slSetup("SITE") + _
-                            "||opid2=" + mOPID2 + "||")
-
-
-                Case "M" 'general removal going to xprod
-                    OutFile.WriteLine( _
-                      "type=" + mRecordType + _
-                      "||operatorid=" + mOperatorID + _
-                      "||storeloc1=" + mStoreLoc1 + _
-                      "||productid=" + mProductID + _
-                      "||serialno=" + mSerial20 + _
-                      "||qty=" + mQty + _
-                      "||lotno=" + mLotNo + _
-                      "||staffid=" + CStr(mStaffid) + _
-                      "||partno=" + mPartNo + _
-                      "||site=" + NORVATECIni.slSetup("SITE") + _
-                      "||ptype=" + mType + "||")
-
-
-                Case "P" 'Prefcards batch
-                    OutFile.WriteLine( _
-                          "type=" + mRecordType + _
-                          "||operatorid=" + mOperatorID + _
-                          "||patientid=" + mPatientID + _
-                          "||episode=" + mEpisode + _
-                          "||staffid=" + CStr(mStaffid) + _
-                          "||site=" + NORVATECIni.slSetup("SITE") + _
-                          "||procdate=" + mProcDate + "||")
-
-                ' storeid is written trimmed. The three IDs come from public Integer fields that
-                ' are 0 unless the caller set them.
-                Case "O" 'Stock Requisition
-                    OutFile.WriteLine( _
-                          "type=" + mRecordType + _
-                          "||staffid=" + CStr(mStaffid) + _
-                          "||maqsid=" + CStr(mTelmeTorId) + _
-                          "||storeid=" + Trim(mStoreLoc1) + _
-                          "||SupplierListId=" + CStr(mSupplierListId) + _
-                          "||StoreCatalogueId=" + CStr(mStoreCatalogueId) + _
-                          "||site=" + NORVATECIni.slSetup("SITE") + _
-                          "||qty=" + mQty + "||")
-
-                Case "R" 'Buy-In from order
-                    OutFile.WriteLine( _
-                          "type=" + mRecordType + _
-                          "||staffid=" + CStr(mStaffid) + _
-                          "||PONumber=" + mPONumber + _
-                          "||productid=" + mProductID + _
-                          "||maqsid=" + CStr(mTelmeTorId) + _
-                          "||lotno=" + mLotNo + _
-                          "||qty=" + mQty + _
-                          "||site=" + NORVATECIni.slSetup("SITE") + _
-                          "||pohid=" + mPOHID.ToString + "||")
-
+            Select Case AI
+                Case "00"
+                    val = s.Substring(2, 18)
+                Case "01"
+                    val = s.Substring(2, 14)
+                Case "02"
+                    val = s.Substring(2, 14)
+                Case "10"
+                    b = s.Substring(2)
+                    GetVarValue(b, val, 20)
+                Case "11"
+                    val = s.Substring(2, 6)
+                Case "13"
+                    val = s.Substring(2, 6)
+                Case "15"
+                    val = s.Substring(2, 6)
+                Case "17"
+                    val = s.Substring(2, 6)
+                Case "20"
+                    val = s.Substring(2, 2)
+                Case "21"
+                    b = s.Substring(2)
+                    GetVarValue(b, val, 20)
+                Case "22"
+                    b = s.Substring(2)
+                    GetVarValue(b, val, 29)
+                Case "30"
+                    b = s.Substring(2)
+                    GetVarValue(b, val, 10)
+                Case "37"
+                    b = s.Substring(2)
+                    GetVarValue(b, val, 8)
+                ' TDBERROR holds "99", so this case also takes AI 99.
+                Case "90", "91", "92", "93", "94", "95", "96", "97", "98", TDBERROR
+                    b = s.Substring(2)
+                    GetVarValue(b, val, 30)
+                Case Else
+                    val = ""
             End Select
-            ' Reached only when every write succeeded.
-            OutFile.Close()
-        Catch FileErr
-            ' Only IOException is caught here. The record is then not written and the caller is
-            ' not told; any other exception passes on to the caller.
-            MsgBox("Could not write record!", MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, "Error writing record")
-        Finally
-            ' A failed write closes the file too.
-            If Not OutFile Is Nothing Then OutFile.Close()
+            If val = "" Then
+                ' From here AI is 3 characters, and the cut at the end uses that length.
+                AI = s.Substring(0, 3)
+                If AI.Substring(0, 2) = "23" Then
+                    b = s.Substring(3)
+                    GetVarValue(b, val, 19)
+                End If
+
+                Select Case AI
+                    Case "240"
+                        b = s.Substring(3)
+                        GetVarValue(b, val, 30)
+                    Case "250"
+                        b = s.Substring(3)
+                        GetVarValue(b, val, 30)
+                    Case "400"
+                        b = s.Substring(3)
+                        GetVarValue(b, val, 29)
+                    Case "410"
+                        val = s.Substring(3, 13)
+                    Case "411"
+                        val = s.Substring(3, 13)
+                    Case "412"
+                        val = s.Substring(3, 13)
+                    Case "420"
+                        b = s.Substring(3)
+                        GetVarValue(b, val, 9)
+                    Case "421"
+                        b = s.Substring(3)
+                        GetVarValue(b, val, 12)
+                    Case Else
+                        ' Keeps the value of an AI 23x read above.
+                        If AI.Substring(0, 2) <> "23" Then val = ""
+                End Select
+            End If
+            If val = "" Then
+                ' From here AI is 4 characters. The first three digits pick a measure family
+                ' (310-369), whose value is always 6 characters after the 4-digit AI.
+                AI = s.Substring(0, 4)
+                Try
+                    iAI = Convert.ToInt16(AI.Substring(0, 3))
+                Catch e
+                    iAI = 0
+                End Try
+                Select Case iAI
+                    Case 310 To 316
+                        val = s.Substring(4, 6)
+                    Case 320 To 336
+                        val = s.Substring(4, 6)
+                    Case 340 To 356
+                        val = s.Substring(4, 6)
+                    Case 360 To 369
+                        val = s.Substring(4, 6)
+                    Case Else
+                        val = ""
+                End Select
+
+                If val = "" Then
+                    Select Case AI
+                        Case "8001"
+                            val = s.Substring(4, 14)
+                        Case "8002"
+                            b = s.Substring(4)
+                            GetVarValue(b, val, 20)
+                        Case "8003"
+                            b = s.Substring(4)
+                            GetVarValue(b, val, 30)
+                        Case "8004"
+                            b = s.Substring(4)
+                            GetVarValue(b, val, 30)
+                        Case "8005"
+                            val = s.Substring(4, 6)
+                        Case "8100"
+                            val = s.Substring(4, 6)
+                        Case "8101"
+                            val = s.Substring(4, 10)
+                        Case "8102"
+                            val = s.Substring(4, 2)
+                        Case Else
+                            val = ""
+                    End Select
+                End If
+            End If
+        Catch e
+            val = ""
         End Try
+        Try
+            If val <> "" Then
+                ' Drops the AI and its value, then one GS (Chr 29) separator if present. For
+                ' "0112345678901234" followed by "10LOT7", 2 + 14 characters are removed and
+                ' "10LOT7" is left.
+                s = s.Substring(AI.Length + val.Length)
+                If s.Length > 0 Then
+                    If s(0) = Chr(29) Then
+                        s = s.Substring(1)
+                    End If
+                End If
+            Else
+                s = s.Substring(1, 1)
+            End If
+        Catch e
+            ' A leftover that matches no known AI is cut to one character, so the caller's loop
+            ' (Length > 3) stops.
+            val = ""
+            s = ""
+        End Try
+
     End Sub
 
-End Class
+    ''' <summary>
+    ''' Returns the literal "NOT FOUND" when the AI is absent. A tail of 3 characters or fewer is
+    ''' never analysed.
+    ''' </summary>
+    Public Function Get_Value_For_GS1_AI(ByVal pAI As String, ByVal pBarcode As String) As String
+        '========================================================================================
+        'To extract data from GS1 Data Bar
+        'PARAMETERS: pAI is the Application Identifier you are looking for
+        '            pBarcode is the barcode being anaylsed
+        '========================================================================================
+        'This function will break the GS1 Barcode into its components. Pass each component to the
+        'Get_Value_For_GS1_AI routine to extract the values for the required AIs
+        '========================================================================================
+
+        Dim s, sAI, AIdata As String
+
+        sAI = ""
+        AIdata = ""
+        s = Trim(pBarcode)
+        ' Analyse shortens s on every pass, so the loop ends.
+        While sAI <> pAI And s.Length > 3
+            Analyse(s, sAI, AIdata)
+        End While
+        If sAI = pAI Then
+            s = AIdata
+        Else
+            s = "NOT FOUND"
+        End If
+        Get_Value_For_GS1_AI = s
+
+    End Function
+
+#Region "System Classes"
+    Class NORVATECIniRecord
+        Public slSetup As New StringList
+        ''' <summary>
+        ''' Settings are read at construction, so appdir must already point at the folder holding
+        ''' norvatec.ini.
+        ''' </summary>
+        Public Sub New()
+            MyBase.New()
+            GetIniValues()
+            net = New Network(True, 5)
+        End Sub
+        Private net As Network
+        Public Function NWisConnected() As Boolean
+            NWisConnected = Network.Connected
+        End Function
+        Public Sub Dispose()
+            MyBase.Finalize()
+            GC.SuppressFinalize(Me)
+        End Sub
+        Public Sub GetIniValues()
+            Try
+                slSetup.Clear()
+                Dim imark As Integer
+                Dim stxt, sname As String
+                Dim srff As StreamReader
+                srff = New StreamReader(appdir & "norvatec.ini", True)
+                Dim ssetup As Boolean = False
+
+                ' Lines before "[Setup]" are skipped. If that header is missing, slSetup stays
+                ' empty.
+                While Not ssetup
+                    stxt = srff.ReadLine
+                    If stxt Is Nothing Then Exit While
+                    If stxt = "[Setup]" Then ssetup = True
+                End While
+                If ssetup Then
+                    stxt = srff.ReadLine
+                    While Not stxt Is Nothing
+                        ' Splits on the first "=" only, so values may contain "=". "KEY=a=b"
+                        ' stores "a=b" under "KEY". Lines without "=" are ignored.
+                        imark = stxt.IndexOf("=")
+                        If imark > -1 Then
+                            sname = stxt.Substring(0, imark)
+                            slSetup.Add(sname, stxt.Substring(imark + 1, stxt.Length - (imark + 1)))
+                        End If
+                        stxt = srff.ReadLine
+                    End While
+                End If
+                srff.Close()
+            Catch e As IO.IOException
+                MsgBox("Could not read INI file.", MsgBoxStyle.Exclamation)
+            End Try
+        End Sub
+        Public Sub SaveIniValues()
+            Dim i As Integer = 0
+            Dim fStream As StreamWriter
+
+            ' The delete runs outside the Try, so its exceptions reach the caller.
+            File.Delete(appdir & "NORVATEC.INI")
+            Try
+                fStream = New StreamWriter(appdir & "NORVATEC.INI", True)
+                ' Only a [Setup] section is written, holding exactly the keys in slSetup.
+                fStream.WriteLine("[Setup]") '- setup parameters section
+                For i = 0 To slSetup.Count - 1
+                    fStream.WriteLine(slSetup.GetKey(i) & "=" & slSetup.Get(i))
+                Next
+                fStream.Flush()
+                fStream.Close()
+                ' Rereads the file so slSetup matches what was saved.
+                GetIniValues()
+            Catch e As IO.IOException
+
+                MsgBox("Could not write to INI file.", MsgBoxStyle.Exclamation)
+
+            End Try
+
+        End Sub
+
+    End Class
+
+#End Region
+
+End Module
