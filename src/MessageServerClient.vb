@@ -42,7 +42,7 @@ Public Class MessageServerClient
     Function CheckOpIDPermission(ByVal operatorID As String, ByVal iPermis As Integer) As String
         Dim sendBuffer As New StringList
 
-        sendBuffer("type") = "1003"
+        sendBuffer("type") = TCHECKOPDETAILS
         sendBuffer("opid") = operatorID
         sendBuffer("permission") = iPermis.ToString
 
@@ -53,14 +53,14 @@ Public Class MessageServerClient
             ' An error reply or an exception gives "NOT FOUND". Any other reply type leaves the
             ' result as Nothing.
             Select Case sendBuffer.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     ' The message box is modal and blocks the calling thread until the operator
                     ' dismisses it.
                     MsgBox("DB Error: " & sendBuffer.Item("result"))
 
                     CheckOpIDPermission = "NOT FOUND" ' invalid operator ID
                     Exit Function
-                Case "1003"
+                Case TCHECKOPDETAILS
                     CheckOpIDPermission = sendBuffer.Item("result")
                     Exit Function
                 Case Else
@@ -82,17 +82,17 @@ Public Class MessageServerClient
     Sub CheckItemAndSerialNo(ByRef sldata As StringList)
         ' Fields are sent and returned in sldata itself. Failure is shown to the caller as "NOT
         ' FOUND" in "prodcode".
-        sldata.Set("type", "1013")
+        sldata.Set("type", TCHECKITEMANDSERIALNO)
         dbug("Getting ONLINE check for " & sldata.Item("prodcode") & "/" & sldata.Item("serialno"), 2)
         Try
             SendList(sldata)
             Select Case sldata.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sldata.Item("result"))
                     sldata.Set("prodcode", "NOT FOUND")
                     dbug("procode not found", 2)
 
-                Case "1013"
+                Case TCHECKITEMANDSERIALNO
                 Case Else
                     ' invalid message type
             End Select
@@ -105,7 +105,7 @@ Public Class MessageServerClient
     Sub CheckPatientValid(ByRef sldata As StringList)
 
         ' No reply type is checked here. Only a send or receive exception sets "result" to "9".
-        sldata.Set("type", "1015")
+        sldata.Set("type", TPATIENTVALID)
         Try
             SendList(sldata)
         Catch ex As Exception
@@ -120,13 +120,13 @@ Public Class MessageServerClient
     Sub GetBackOrderQty(ByRef slData As StringList)
         ' An error reply marks "prodcode", while an exception blanks "boqty" instead, so callers
         ' need to check both.
-        slData.Set("type", "1030")
+        slData.Set("type", TGET_BO_QTY)
         Try
             SendList(slData)
             Select Case slData.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     slData.Set("prodcode", "NOT FOUND")
-                Case "1030"
+                Case TGET_BO_QTY
 
                 Case Else
                     ' invalid message type
@@ -137,16 +137,16 @@ Public Class MessageServerClient
     End Sub
     'Product data
     Sub GetProductData(ByRef sldata As StringList)
-        sldata.Set("type", "1005")
+        sldata.Set("type", TGETPRODUCTDATA)
         dbug("Getting ONLINE productdata for " & sldata.Item("prodcode"), 2)
         Try
             SendList(sldata)
             Select Case sldata.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     sldata.Set("prodcode", "NOT FOUND")
                     dbug("procode not found", 2)
 
-                Case "1005"
+                Case TGETPRODUCTDATA
                     dbug("stercomb = " & sldata.Item("stercomb"), 2)
 
                 Case Else
@@ -158,17 +158,17 @@ Public Class MessageServerClient
     End Sub
     'Product data
     Sub GetProductFromPartNo(ByRef sldata As StringList)
-        sldata.Set("type", "1021")
+        sldata.Set("type", TGETPRODUCTFROMPARTNO)
         dbug("Getting ONLINE productdata for " & sldata.Item("prodcode"), 2)
         Try
             SendList(sldata)
-            ' The reply to a 1021 request is matched as type "1005", the same as GetProductData.
+            ' The reply to TGETPRODUCTFROMPARTNO is matched as TGETPRODUCTDATA, as in GetProductData.
             Select Case sldata.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     sldata.Set("prodcode", "NOT FOUND")
                     dbug("procode not found", 2)
 
-                Case "1005"
+                Case TGETPRODUCTDATA
                     dbug("stercomb = " & sldata.Item("stercomb"), 2)
 
                 Case Else
@@ -180,17 +180,17 @@ Public Class MessageServerClient
     End Sub
 
     Sub GetDescForProd(ByRef sldata As StringList)
-        sldata.Set("type", "1029")
+        sldata.Set("type", TGET_DESC_FOR_PROD)
         dbug("Getting ONLINE descriptions for " & sldata.Item("prodcode"), 2)
         Try
             SendList(sldata)
             Select Case sldata.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     sldata.Set("prodcode", "NOT FOUND")
                     dbug("procode not found", 2)
 
-                ' The reply to a 1029 request is matched as type "1005".
-                Case "1005"
+                ' The reply to a TGET_DESC_FOR_PROD request is matched as TGETPRODUCTDATA.
+                Case TGETPRODUCTDATA
 
 
                 Case Else
@@ -201,16 +201,16 @@ Public Class MessageServerClient
         End Try
     End Sub
     Sub GetAllDescsForPartNo(ByRef sldata As StringList)
-        sldata.Set("type", "1028")
+        sldata.Set("type", TGET_ALL_DESCS_FOR_PARTNO)
         dbug("Getting ONLINE part no descriptions for " & sldata.Item("prodcode"), 2)
         Try
             SendList(sldata)
             Select Case sldata.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     sldata.Set("prodcode", "NOT FOUND")
                     dbug("procode not found", 2)
 
-                Case "1028"
+                Case TGET_ALL_DESCS_FOR_PARTNO
 
 
                 Case Else
@@ -222,16 +222,16 @@ Public Class MessageServerClient
     End Sub
     Sub GetPrefCardDetails(ByRef sldata As StringList)
         ' An error reply marks "prodcode", but an exception marks "result".
-        sldata.Set("type", "1023")
+        sldata.Set("type", TGETPREFCARDDETAILS)
         dbug("Getting ONLINE prefcarddetails for " & sldata.Item("prov"), 2)
         Try
             SendList(sldata)
             Select Case sldata.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     sldata.Set("prodcode", "NOT FOUND")
                     dbug("procode not found", 2)
 
-                Case "1023"
+                Case TGETPREFCARDDETAILS
                     dbug("result = " & sldata.Item("result"), 2)
 
                 Case Else
@@ -243,16 +243,16 @@ Public Class MessageServerClient
     End Sub
 
     Sub Patientfound(ByRef sldata As StringList)
-        sldata.Set("type", "1014")
+        sldata.Set("type", TPATIENTFOUND)
         Try
             SendList(sldata)
             Select Case sldata.Item("type")
                 ' An error reply only shows a message and leaves the reply fields in sldata. An
                 ' exception marks "prodcode".
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sldata.Item("result"))
 
-                Case "1014"
+                Case TPATIENTFOUND
 
                 Case Else
                     ' invalid message type
@@ -265,7 +265,7 @@ Public Class MessageServerClient
     'special function which returns the part number for a given global trade item number (GTIN)
     Function GetPartNoFromGTIN(ByVal pGTIN As String) As String
         Dim sendBuffer As New StringList
-        sendBuffer("type") = "1031"
+        sendBuffer("type") = TGET_PARTNO_FROM_GS1
         sendBuffer("gtin") = pGTIN
 
         ' The default is set first, so an error reply, an exception or an unknown reply type all
@@ -275,10 +275,10 @@ Public Class MessageServerClient
             SendList(sendBuffer)
 
             Select Case sendBuffer.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sendBuffer.Item("result"))
                     GetPartNoFromGTIN = "-1" ' invalid GTIN
-                Case "1031"
+                Case TGET_PARTNO_FROM_GS1
                     GetPartNoFromGTIN = sendBuffer.Item("part_number")
                 Case Else
                     ' invalid message type
@@ -296,7 +296,7 @@ Public Class MessageServerClient
 
     Function StoreOwnsItem(ByVal sLoc As String, ByVal sSerNo As String) As Boolean
         Dim sendBuffer As New StringList
-        sendBuffer("type") = "1007"
+        sendBuffer("type") = TSTOREOWNSITEM
         sendBuffer("storeloc") = sLoc
         sendBuffer("serialno") = sSerNo
 
@@ -304,11 +304,11 @@ Public Class MessageServerClient
             SendList(sendBuffer)
 
             Select Case sendBuffer.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sendBuffer.Item("result"))
                     StoreOwnsItem = False ' invalid location
                     Exit Function
-                Case "1007"
+                Case TSTOREOWNSITEM
                     ' With a String compared to 0, VB converts "result" to a number. Text that is
                     ' not numeric throws and is caught, giving False.
                     If sendBuffer.Item("result") = 0 Then
@@ -333,7 +333,7 @@ Public Class MessageServerClient
 
     Function OKtoAssign(ByVal sSerNo As String) As Boolean
         Dim sendBuffer As New StringList
-        sendBuffer("type") = "1010"
+        sendBuffer("type") = TOKTOASSIGN
 
         sendBuffer("serialno") = sSerNo
 
@@ -341,11 +341,11 @@ Public Class MessageServerClient
             SendList(sendBuffer)
 
             Select Case sendBuffer.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sendBuffer.Item("result"))
                     OKtoAssign = False ' invalid location
                     Exit Function
-                Case "1010"
+                Case TOKTOASSIGN
                     ' Same rule as StoreOwnsItem: a non-zero numeric "result" allows assignment,
                     ' anything else gives False.
                     If sendBuffer.Item("result") = 0 Then
@@ -368,20 +368,20 @@ Public Class MessageServerClient
 
     Function GetEOC(ByVal sSerNo As String) As String
         Dim sendBuffer As New StringList
-        sendBuffer("type") = "1011"
+        sendBuffer("type") = TGETEOC
         sendBuffer("serialno") = sSerNo
 
         Try
             SendList(sendBuffer)
 
             Select Case sendBuffer.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sendBuffer.Item("result"))
                     ' "-1" marks failure, so a real result of "-1" from the server cannot be told
                     ' apart from it.
                     GetEOC = "-1" ' invalid location
                     Exit Function
-                Case "1011"
+                Case TGETEOC
                     dbug("EOC=" & sendBuffer.Item("result"), 2)
                     GetEOC = sendBuffer.Item("result")
                     Exit Function
@@ -400,18 +400,18 @@ Public Class MessageServerClient
     'Get Patient'
     Function Getpatient(ByVal sSerNo As String) As String
         Dim sendBuffer As New StringList
-        sendBuffer("type") = "1012"
+        sendBuffer("type") = TGETPATIENT
         sendBuffer("serialno") = sSerNo
 
         Try
             SendList(sendBuffer)
 
             Select Case sendBuffer.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sendBuffer.Item("result"))
                     Getpatient = "-1" ' invalid location
                     Exit Function
-                Case "1012"
+                Case TGETPATIENT
                     ' An unknown reply type returns Nothing rather than "-1".
                     Getpatient = sendBuffer.Item("result")
                     Exit Function
@@ -432,7 +432,7 @@ Public Class MessageServerClient
     ' check that the store/location owns the item
     Function StoreOwnsBuyIn(ByVal sType As String, ByVal sLoc As String, ByVal sProd As String, ByVal sSerNo As String, ByVal sLotNo As String, ByVal iQty As Integer) As Boolean
         Dim sendBuffer As New StringList
-        sendBuffer("type") = "1008"
+        sendBuffer("type") = TSTOREOWNSBUYIN
         sendBuffer("ptype") = sType
         sendBuffer("storeloc") = sLoc
         sendBuffer("productid") = sProd
@@ -446,11 +446,11 @@ Public Class MessageServerClient
             SendList(sendBuffer)
 
             Select Case sendBuffer.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sendBuffer.Item("result"))
                     StoreOwnsBuyIn = False ' invalid location
                     Exit Function
-                Case "1008"
+                Case TSTOREOWNSBUYIN
                     ' A "result" of 0 or text that is not numeric gives False. Any other number
                     ' gives True.
                     If sendBuffer.Item("result") = 0 Then
@@ -495,18 +495,18 @@ Public Class MessageServerClient
     ' check item processing flag
     Function CheckItemProcessing(ByVal operatorID As String, ByVal serialNo As String) As Integer
         Dim sendBuffer As New StringList
-        sendBuffer("type") = "1001"
+        sendBuffer("type") = TCHECKITEMPROCESSING
         sendBuffer("serialno") = serialNo
 
         Try
             SendList(sendBuffer)
 
             Select Case sendBuffer.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sendBuffer.Item("result"))
                     CheckItemProcessing = -1 ' invalid serialno
                     Exit Function
-                Case "1001"
+                Case TCHECKITEMPROCESSING
                     ' A non-numeric "result" throws FormatException and is caught, giving -1. An
                     ' unknown reply type returns 0.
                     CheckItemProcessing = Convert.ToInt32(sendBuffer.Item("result"))
@@ -527,18 +527,18 @@ Public Class MessageServerClient
     ' check item status
     Function CheckItemStatus(ByVal operatorID As String, ByVal serialNo As String) As Integer
         Dim sendBuffer As New StringList
-        sendBuffer("type") = "1002"
+        sendBuffer("type") = TCHECKITEMSTATUS
         sendBuffer("serialno") = serialNo
 
         Try
             SendList(sendBuffer)
 
             Select Case sendBuffer.Item("type")
-                Case "99" 'error
+                Case TDBERROR 'error
                     MsgBox("DB Error: " & sendBuffer.Item("result"))
                     CheckItemStatus = -1 ' invalid serialno
                     Exit Function
-                Case "1002"
+                Case TCHECKITEMSTATUS
                     ' An error reply or a bad "result" gives -1. An unknown reply type returns 0,
                     ' which is indistinguishable from a server status of 0.
                     CheckItemStatus = Convert.ToInt32(sendBuffer.Item("result"))
