@@ -56,10 +56,8 @@ Public Class frmMain0
         If lblIPAddr.Text = "IP:127.0.0.1" Then lblIPAddr.Text = "IP:<n/a>"
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain0_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'the app will terminate if there is a running instance
-
-        Dim prev As New PrevInstance
 
         If PrevInstance.IsInstanceRunning Then
             ExitApp()
@@ -179,7 +177,7 @@ Public Class frmMain0
         Dim bok As Boolean
         Dim sDesc As String
 
-        General.currentRec = New BaseRecord("A")
+        General.currentRec = New BaseRecord(General.PROCESSRECORD)
         General.currentRec.SetDateAndTime()
         General.currentFunction = General.ProgramFunction.SterilizingProcess
 
@@ -319,7 +317,7 @@ Public Class frmMain0
         Dim iRtn As Integer
         Dim bFinished As Boolean
 
-        General.currentRec = New BaseRecord("C")
+        General.currentRec = New BaseRecord(General.PATIENTITEMRECORD)
         General.currentFunction = General.ProgramFunction.PatientItems
 
         'Set the pre-alloc flag
@@ -430,7 +428,7 @@ Public Class frmMain0
                 ' The reply holds one record per "^"-separated part, with fields split on "|".
                 ' A reply "a|..^^b|.." splits into "a|..", "" and "b|..", and the empty part
                 ' is skipped. A reply with no item at all is treated as an empty card.
-                arrparts = sReturnedRecs.Split(CType("^", Char))
+                arrparts = sReturnedRecs.Split("^"c)
                 For Each partrec In arrparts
                     If partrec <> "" Then
                         mypcitems.LoadFromString(partrec, "|")
@@ -754,7 +752,7 @@ Public Class frmMain0
         Dim sDesc As String
 
 
-        General.currentRec = New BaseRecord("G")
+        General.currentRec = New BaseRecord(General.CANCELPATIENTRECORD)
         General.currentFunction = General.ProgramFunction.CancelPatientItem
 
         General.Op_Inst.clear()
@@ -969,7 +967,7 @@ Public Class frmMain0
     Private Sub lbPatientReport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbPatientReport.Click
         'generate a patient report by operator
 
-        General.currentRec = New BaseRecord("P")
+        General.currentRec = New BaseRecord(General.PATIENTREPORT)
 
         General.Op_Inst.clear()
         General.oDisplayInfo.Items.Clear()
@@ -1018,7 +1016,7 @@ Public Class frmMain0
         Dim bok, bCheckOK As Boolean
         Dim sDesc As String
 
-        General.currentRec = New BaseRecord("B")
+        General.currentRec = New BaseRecord(General.ISSUEITEMRECORD)
         General.currentRec.SetDateAndTime()
         General.currentFunction = General.ProgramFunction.StoreIssue
 
@@ -1207,7 +1205,7 @@ Public Class frmMain0
         Dim bok, bCheckOK As Boolean
         Dim sDesc As String
 
-        General.currentRec = New BaseRecord("D")
+        General.currentRec = New BaseRecord(General.STORERECORD)
         General.currentRec.SetDateAndTime()
         General.currentFunction = General.ProgramFunction.StoreReceipt
 
@@ -1341,7 +1339,7 @@ Public Class frmMain0
         Dim sLotNoType As String
 
 
-        General.currentRec = New BaseRecord("R")
+        General.currentRec = New BaseRecord(General.PORECEIPT)
         General.currentRec.SetDateAndTime()
         General.currentFunction = General.ProgramFunction.POReceipt
 
@@ -1448,7 +1446,7 @@ skip:
         Dim sBOQTY As String
         Dim sl, sl2 As StringList
 
-        General.currentRec = New BaseRecord("O")
+        General.currentRec = New BaseRecord(General.PURCHASEORDER)
         General.currentFunction = General.ProgramFunction.ShoppingCart
 
         General.Op_Inst.clear()
@@ -1643,7 +1641,7 @@ skip:
         End If
 
         '#850 - add data to an LSDATA record if doing stocktake
-        General.currentRec = New BaseRecord("L")
+        General.currentRec = New BaseRecord(General.RESETSTOCKRECORD)
         General.currentRec.SetDateAndTime()
 
         If Not ([Operator].GetOperatorDetails(False)) Then
@@ -1784,7 +1782,7 @@ skip:
         'unlike stocktake - no need to check the aggregated values
 
         '#850 - add data to an LSDATA record if doing stocktake
-        General.currentRec = New BaseRecord("M")
+        General.currentRec = New BaseRecord(General.STOCKTAKERECORD)
         General.currentRec.SetDateAndTime()
 
         If Not ([Operator].GetOperatorDetails(False)) Then

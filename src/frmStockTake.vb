@@ -41,7 +41,7 @@ Public Class frmStockTake
 
         ' One record is built here, and its date, time, operator and store apply to every item
         ' saved in this session.
-        currentRec = New BaseRecord("M")
+        currentRec = New BaseRecord(STOCKTAKERECORD)
         currentRec.SetDateAndTime()
         currentRec.OperatorID = Op_Inst.OpCode
         ' The ID is taken from the hidden list at the index of the visible name.
@@ -157,7 +157,7 @@ Public Class frmStockTake
         If cbStores.SelectedIndex = -1 Then Exit Sub
         If MsgBox("Delete all stock records for " & cbStores.SelectedItem & " Are you sure?", MsgBoxStyle.YesNo, "") = vbYes Then
             ' A reset saves one record that carries only the operator and the store.
-            currentRec = New BaseRecord("L")
+            currentRec = New BaseRecord(RESETSTOCKRECORD)
             currentRec.OperatorID = Op_Inst.OpCode
             currentRec.StoreLoc1 = CStr(cbStoreIDs.Items(cbStores.SelectedIndex))
             currentRec.Save()
