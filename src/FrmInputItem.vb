@@ -409,7 +409,7 @@ Public Class FrmInputItem
             End While
             ' The list must already hold at least iLastItemScanned + 1 entries, or this index
             ' throws.
-            General.oDisplayInfo.Items(CInt(General.iLastItemScanned)) = "Item: " & slData("prodcode") & slData("serialno")
+            General.oDisplayInfo.Items(General.iLastItemScanned) = "Item: " & slData("prodcode") & slData("serialno")
             lblDesc.Text = slData("proddesc")
             Dim s As String = ""
             ' A VB string compares equal to Nothing when it is empty, so only a non-empty rebate

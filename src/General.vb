@@ -172,9 +172,7 @@ Public Module General
         If iScreenwidth >= 246 Then
             For Each ctl In frm
                 If TypeOf ctl Is Panel And ctl.Top = 0 Then
-                    Dim p As Panel
-                    p = CType(ctl, Panel)
-                    p.Width = iScreenwidth
+                    ctl.Width = iScreenwidth
                 Else
                     ctl.Left += ((iScreenwidth - 240) \ 2)
                 End If
@@ -277,8 +275,7 @@ Public Module General
                 Case "37"
                     b = s.Substring(2)
                     GetVarValue(b, val, 8)
-                ' TDBERROR holds "99", so this case also takes AI 99.
-                Case "90", "91", "92", "93", "94", "95", "96", "97", "98", TDBERROR
+                Case "90", "91", "92", "93", "94", "95", "96", "97", "98", "99"
                     b = s.Substring(2)
                     GetVarValue(b, val, 30)
                 Case Else

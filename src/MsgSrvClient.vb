@@ -45,9 +45,9 @@ ByVal iQty As Integer, Optional ByRef bIsExpired As Boolean = False) As Boolean
         Try
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
             SQLServerStuff.sqlGetStoreOwnsBuyin(slData)
-            bIsExpired = CBool(slData("expired") = "1")
+            bIsExpired = slData("expired") = "1"
             ' A missing "result" key reads as Nothing, which gives False.
-            Return CBool(slData("result") = "1")
+            Return slData("result") = "1"
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
             slData = Nothing

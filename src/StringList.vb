@@ -59,7 +59,6 @@ Public Class StringList
         'convert the string list to a string
         Dim s As String = ""
         Dim I As Integer
-        Dim rtn As String
 
         For I = 0 To Me.Count - 1
             s = s + Me.GetKey(I) + "=" + Me(I)
@@ -67,8 +66,7 @@ Public Class StringList
                 s = s + "|"
             End If
         Next
-        rtn = s
-        Return rtn
+        Return s
     End Function
 
     ''' <summary>

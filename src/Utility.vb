@@ -158,10 +158,8 @@ Public Module Utility
 
         Dim hwnd As IntPtr
         Dim hwndWindow As IntPtr
-        Dim theMenu As MainMenu
         Dim nHideHeight As Integer
-        theMenu = CType(Nothing, MainMenu)
-        frm.Menu = theMenu
+        frm.Menu = Nothing
 
         L.Text = frmMainInstance.lblDummy.Text
 
